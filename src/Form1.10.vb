@@ -6,7 +6,7 @@ Partial Public Class Form1
     Public WithEvents mruList As CMRmedia.MRUMenu
 
     '新規作成で処理を分岐する
-    Private Sub NewNToolStripMenuItem_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub NewNToolStripMenuItem_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewNToolStripMenuItem.Click
         Dim retstring As String
 
         'タイプ選択ダイアログの生成
@@ -218,7 +218,7 @@ Partial Public Class Form1
     '********************************************************************************
     '各Mapデータファイルオープン
 
-    Private Sub OpenOToolStripMenuItem_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OpenOToolStripMenuItem_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenOToolStripMenuItem.Click
 
         Dim myopenfile As New OpenFileDialog
         myopenfile.Title = My.Resources.openfileform_title

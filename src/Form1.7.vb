@@ -259,7 +259,7 @@ Partial Public Class Form1
         Return True
     End Function
 
-    Private Sub MapConfirmToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub MapConfirmToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MapConfirmToolStripMenuItem.Click
         If ConnectToolStripMenuItem.Checked = False Then
             ConnectToolStripMenuItem_Click(sender, e)
             If ConnectToolStripMenuItem.Checked = False Then Exit Sub
@@ -310,7 +310,7 @@ Partial Public Class Form1
         Exit Sub
     End Sub
 
-    Private Sub TPSSettingToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub TPSSettingToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TPSSettingToolStripMenuItem.Click
         If ConnectToolStripMenuItem.Checked = False Then
             ConnectToolStripMenuItem_Click(sender, e)
             If ConnectToolStripMenuItem.Checked = False Then Exit Sub
@@ -322,7 +322,7 @@ Partial Public Class Form1
         Exit Sub
     End Sub
 
-    Private Sub RevLimitToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub RevLimitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RevLimitToolStripMenuItem.Click
         If ConnectToolStripMenuItem.Checked = False Then
             ConnectToolStripMenuItem_Click(sender, e)
             If ConnectToolStripMenuItem.Checked = False Then Exit Sub

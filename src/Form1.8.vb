@@ -17,7 +17,7 @@ Partial Public Class Form1
     Public commBusy As Boolean
     Public commUse As Boolean
 
-    Public Function readdata(ByVal formtitle As String, ByVal banks As Integer()) As Object
+    Public Function readdata(ByVal formtitle As String, ByVal ParamArray banks As Integer()) As Object
         Dim i, k, TimeoutCounter, address, loadcounter, sum As Integer
         Dim high1 As Byte
         Dim low1 As Byte

@@ -25,7 +25,7 @@ Partial Public Class Form1
     Public nowVolt As Integer
     Public nowRate As Integer
 
-    Public Function writedata(ByVal formtitle As String, ByVal banks As Integer()) ' data bytes
+    Public Function writedata(ByVal formtitle As String, ByVal ParamArray banks As Integer()) ' data bytes
 
         Dim flag As Boolean = True
         Dim timeout As Integer
@@ -330,7 +330,7 @@ Partial Public Class Form1
         Return True
     End Function
 
-    Private Sub LayoutResetToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub LayoutResetToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LayoutResetToolStripMenuItem.Click
         ' adjustment
         adjform_init()
 
@@ -343,7 +343,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Dim value As Integer
 
         ' Polling is skipped while writedata or writeMode holds the link through commUse.
@@ -429,7 +429,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub TestToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TestToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TestToolStripMenuItem.Click
         If ConnectToolStripMenuItem.Checked = False Then
             ' Connects through the menu handler first, and leaves if the link is still down
             ' afterwards.
@@ -445,7 +445,7 @@ Partial Public Class Form1
         selector_form.Dispose()
     End Sub
 
-    Private Sub ReplacerSettingToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ReplacerSettingToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ReplacerSettingToolStripMenuItem.Click
         If ConnectToolStripMenuItem.Checked = False Then
             ConnectToolStripMenuItem_Click(sender, e)
             If ConnectToolStripMenuItem.Checked = False Then Return
@@ -463,7 +463,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub IgnitionModeSettingToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub IgnitionModeSettingToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles IgnitionModeSettingToolStripMenuItem.Click
         If ConnectToolStripMenuItem.Checked = False Then
             ' Uses Connect_noModeCheck instead of the menu handler before opening the ignition
             ' settings.
@@ -480,14 +480,14 @@ Partial Public Class Form1
         selector_form.Dispose()
     End Sub
 
-    Private Sub CelsiusToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CelsiusToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CelsiusToolStripMenuItem.Click
         ' unitTemperature False means Celsius and True means Fahrenheit. The setting is saved
         ' before the menu checks are updated.
         My.Settings.unitTemperature = False
         My.Settings.Save()
         tempmode()
     End Sub
-    Private Sub FahrenheitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FahrenheitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FahrenheitToolStripMenuItem.Click
         My.Settings.unitTemperature = True
         My.Settings.Save()
         tempmode()
@@ -502,13 +502,13 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub CascadeToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CascadeToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CascadeToolStripMenuItem.Click
         LayoutMdi(MdiLayout.Cascade)
     End Sub
-    Private Sub HorizontalToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HorizontalToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HorizontalToolStripMenuItem.Click
         LayoutMdi(MdiLayout.TileHorizontal)
     End Sub
-    Private Sub VerticalToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub VerticalToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles VerticalToolStripMenuItem.Click
         LayoutMdi(MdiLayout.TileVertical)
     End Sub
 

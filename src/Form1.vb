@@ -60,7 +60,7 @@ Partial Public Class Form1
         hComm = 0
     End Sub
     'ツールバーがクリックされた時に呼び出されます
-    Private Sub ConnectToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ConnectToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConnectToolStripButton.Click
         ' The menu item's Checked state is the connection flag, so the button toggles on it.
         If ConnectToolStripMenuItem.Checked = True Then
             DisconnectToolStripMenuItem_Click(sender, e)

@@ -1,0 +1,3 @@
+Public Class ChartForm
+    Inherits System.Windows.Forms.Form
+End Class

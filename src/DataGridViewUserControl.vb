@@ -1,0 +1,3 @@
+Public Class DataGridViewUserControl
+    Inherits System.Windows.Forms.DataGridView
+End Class

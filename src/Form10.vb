@@ -1,0 +1,3 @@
+Public Class Form10
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Form17
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Form26
+    Inherits System.Windows.Forms.Form
+End Class

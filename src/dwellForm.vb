@@ -1,0 +1,3 @@
+Public Class dwellForm
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class myDataGridViewRowHeaderCell
+    Inherits System.Windows.Forms.DataGridViewRowHeaderCell
+End Class
