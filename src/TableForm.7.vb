@@ -93,10 +93,6 @@ Partial Public Class TableForm
     End Function
     Public Sub formTitleSet()
     End Sub
-    Public Sub datagridresize()
-    End Sub
-    Public Sub chartForm_PictureBox5_Refresh()
-    End Sub
     Private Sub childToolStripStatuslabel_Click(ByVal sender As Object, ByVal e As EventArgs)
     End Sub
     Private Sub DataGridView1_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs)
@@ -120,15 +116,5 @@ Partial Public Class TableForm
     Private Sub DataGridViewUserControl1_CellBeginEdit(ByVal sender As Object, ByVal e As DataGridViewCellCancelEventArgs)
     End Sub
     Private Sub dataGridViewTextBox_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
-    End Sub
-    Private Sub GraphToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
-    End Sub
-    Private Sub DwellToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
-    End Sub
-    Private Sub Subform2ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
-    End Sub
-    Private Sub Subform3ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
-    End Sub
-    Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
     End Sub
 End Class
