@@ -47,6 +47,8 @@ Partial Public Class Form1
                 ProgDialog.ProgressBar1.Value = loadcounter
                 ProgDialog.Label1.Text = CStr(Int(ProgDialog.ProgressBar1.Value * 100 / ProgDialog.ProgressBar1.Maximum)) & "%"
                 ProgDialog.Update()
+                ' Lets the Abort button's click reach the dialog between blocks.
+                Application.DoEvents()
                 If (ProgDialog.DialogResult = DialogResult.Abort) Then
                     MessageBox.Show(formtitle & " " & My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     retBool = False

@@ -63,6 +63,8 @@ Partial Public Class Form1
                 ' bar is set before each block is sent, so its last value is 16 below Maximum.
                 ProgDialog.Label1.Text = Int(ProgDialog.ProgressBar1.Value * 100 / ProgDialog.ProgressBar1.Maximum) & "%"    '%表示
                 ProgDialog.Update()
+                ' Lets the Abort button's click reach the dialog between blocks.
+                Application.DoEvents()
                 If ProgDialog.DialogResult = DialogResult.Abort Then
                     MessageBox.Show(formtitle + " " + My.Resources.title_data_abort, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     flag = False
