@@ -77,8 +77,8 @@ Partial Public Class Form1
                 ' Only the first differing point is reported, because the loop exits on it.
                 If b <> a Then
                     ' The reported POINT is an axis value, not the array index. For example, with
-                    ' i = 3, resolution 500 and XMIN 1000, it shows 2500.
-                    err_sub &= vbLf & SUBFORM2_TITLE(childFrm.dataType) & ": POINT=" & (i * SUBFORM_RESOLUTION(childFrm.dataType) + SUBFORM2_XMIN(childFrm.dataType)) & " Data=" & b & " Read=" & a
+                    ' i = 3, resolution 10 and XMIN -20, it shows 10.
+                    err_sub &= vbLf & SUBFORM2_TITLE(childFrm.dataType) & ": POINT=" & (i * SUBFORM2_RESOLUTION(childFrm.dataType) + SUBFORM2_XMIN(childFrm.dataType)) & " Data=" & b & " Read=" & a
                     Exit For
                 End If
             Next
@@ -183,7 +183,7 @@ Partial Public Class Form1
                 a /= SUBFORM2_POINTADJUST(datatype)
                 Dim b As Decimal = subdata2(i)
                 If b <> a Then
-                    err_sub &= vbLf & SUBFORM2_TITLE(datatype) & ": POINT=" & (i * SUBFORM_RESOLUTION(datatype) + SUBFORM2_XMIN(datatype)) & " Data=" & b & " Read=" & a
+                    err_sub &= vbLf & SUBFORM2_TITLE(datatype) & ": POINT=" & (i * SUBFORM2_RESOLUTION(datatype) + SUBFORM2_XMIN(datatype)) & " Data=" & b & " Read=" & a
                     Exit For
                 End If
             Next
