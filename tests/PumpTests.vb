@@ -99,6 +99,9 @@ Public Class PumpTests
         Assert.Empty(seen)
         Assert.Equal(12.3D, CDec(f.enrichdata(2)))
         Assert.EndsWith("*", f.Text)
+        Dim labels = Function() App().StatusStrip1.Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text).ToList()
+        Assert.Contains(f.Text, labels())
         f.Close()
+        Assert.DoesNotContain(f.Text, labels())
     End Sub
 End Class
