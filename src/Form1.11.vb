@@ -146,7 +146,7 @@ Partial Public Class Form1
                 subdata = Convert.ToInt32(subdata * Appsetting.SUBFORM_POINTADJUST_COMPLEMENT(dtype)) / Appsetting.SUBFORM_POINTADJUST_COMPLEMENT(dtype)
                 If subdata > ModelSetting.SUBFORM_Y_MAX(dtype) Or subdata < ModelSetting.SUBFORM_Y_MIN(dtype) Then
                     MessageBox.Show(My.Resources.comm_failure_num &
-                        vbLf & Appsetting.SUBFORM2_TITLE(dtype) & ": Rpm=" & de_ser_SubX * Appsetting.SUBFORM_RESOLUTION(dtype) &
+                        vbLf & Appsetting.SUBFORM_TITLE(dtype) & ": Rpm=" & de_ser_SubX * Appsetting.SUBFORM_RESOLUTION(dtype) &
                         " Read=" & subdata & vbLf & vbLf,
                         My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ProgDialog.Close()
