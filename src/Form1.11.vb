@@ -437,7 +437,7 @@ Partial Public Class Form1
         End If
         databuf = databuf / 10
 
-        If databuf < -10 Then
+        If databuf < -180 Then
             databuf = -180
         End If
         If databuf > 180 Then
@@ -456,7 +456,7 @@ Partial Public Class Form1
         End If
         databuf = databuf / 10
 
-        If databuf < -10 Then
+        If databuf < -180 Then
             databuf = -180
         End If
         If databuf > 180 Then

@@ -124,7 +124,7 @@ Partial Public Class Form1
 
 
         'Compare Cam Open and Cam Close.
-        camdegree = (readTemp(64) * 256 + readTemp(65)) / 10
+        camdegree = ((readTemp(64) * 256 + readTemp(65) + 32768) Mod 65536 - 32768) / 10
         ' Cam angles are stored in tenths of a degree, so bytes 1 and 44 (300) mean 30.0. Cam
         ' mismatches count as errors, while text fields below only raise warnings.
         If camdegree = childFrm.openCamAngle Then
@@ -132,7 +132,7 @@ Partial Public Class Form1
         Else
             errortxt &= vbLf & "Open Cam Angle = " & camdegree
         End If
-        camdegree = (readTemp(66) * 256 + readTemp(67)) / 10
+        camdegree = ((readTemp(66) * 256 + readTemp(67) + 32768) Mod 65536 - 32768) / 10
         If camdegree = childFrm.closeCamAngle Then
 
         Else
@@ -283,13 +283,13 @@ Partial Public Class Form1
 
 
         'Compare Cam Open and Cam Close.
-        camdegree = (readTemp(64) * 256 + readTemp(65)) / 10
+        camdegree = ((readTemp(64) * 256 + readTemp(65) + 32768) Mod 65536 - 32768) / 10
         If camdegree = camopen Then
 
         Else
             errortxt &= vbLf & "Open Cam Angle = " & camdegree
         End If
-        camdegree = (readTemp(66) * 256 + readTemp(67)) / 10
+        camdegree = ((readTemp(66) * 256 + readTemp(67) + 32768) Mod 65536 - 32768) / 10
         If camdegree = camclose Then
 
         Else

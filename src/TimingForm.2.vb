@@ -15,7 +15,7 @@ Partial Public Class TimingForm
     '　引数：None
     '　戻値：None
     '-----------------------------------------------------------------------------------
-    Private Sub PasteVToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub PasteVToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PasteToolStripMenuItem.Click, PasteToolStripMenuItem2.Click, PasteToolStripMenuItem3.Click, PastePToolStripMenuItem.Click, PasteToolStripButton.Click
         Dim cellvalue As Decimal
         Dim Table As DataGridView
         Dim rows() As String
@@ -373,7 +373,7 @@ Partial Public Class TimingForm
         Call calcAngleTime()
         Return True
     End Function
-    Private Sub ValuesetToolStripButton_Click(sender As Object, e As EventArgs)
+    Private Sub ValuesetToolStripButton_Click(sender As Object, e As EventArgs) Handles ValuesetToolStripButton.Click
         Dim number As Decimal
 
         If ValueSetToolStripComboBox.Text <> "" And Decimal.TryParse(ValueSetToolStripComboBox.Text, number) Then
@@ -550,7 +550,7 @@ Partial Public Class TimingForm
     '　引数：None
     '　戻値：None
     '-----------------------------------------------------------------------------------
-    Private Sub UndoToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub UndoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UndoToolStripMenuItem.Click, UndoUToolStripMenuItem.Click, UndoToolStripButton.Click
         Dim i As Integer
         Dim tableData As DataGridViewUserControl = DataGridViewUserControl1
 
@@ -590,7 +590,7 @@ Partial Public Class TimingForm
     '　引数：None
     '　戻値：None
     '-----------------------------------------------------------------------------------
-    Private Sub RedoToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub RedoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RedoToolStripMenuItem.Click, RedoRToolStripMenuItem.Click, RedoToolStripButton.Click
         Dim i As Integer
         Dim tableData As DataGridViewUserControl = DataGridViewUserControl1
         saveFlag = False
