@@ -217,8 +217,7 @@ Partial Public Class TimingForm
             AddHandler .CellMouseClick, AddressOf DataGridViewUserControl1_CellMouseClick
             AddHandler .CellValueChanged, AddressOf DataGridViewUserControl1_CellValueChanged
             AddHandler .DataError, AddressOf DataGridViewUserControl1_DataError
-            AddHandler .CellValidating, AddressOf DataGridViewUserControl1_CellValidating
-            AddHandler .CellParsing, AddressOf DataGridViewUserControl1_CellParsing
+            AddHandler .CellEndEdit, AddressOf DataGridViewUserControl1_CellEndEdit
             AddHandler .CellBeginEdit, AddressOf DataGridViewUserControl1_CellBeginEdit
         End With
         Me.Controls.Add(DataGridViewUserControl1)
@@ -371,29 +370,23 @@ Partial Public Class TimingForm
         If refreshDisable = False Then Call calcAngleTime()
     End Sub
 
+    ' A typed value that is not a number is refused with a message and stays in the editor.
     Private Sub DataGridViewUserControl1_DataError(sender As Object, e As DataGridViewDataErrorEventArgs)
         e.ThrowException = False
         e.Cancel = True
-    End Sub
-
-    ' A typed value must be a number; it is then clamped to the type's range and rounded to its
-    ' resolution (1 / MAP_POINTADJUST), as the controller stores it.
-    Private Sub DataGridViewUserControl1_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs)
-        Dim value As Decimal
-        If e.RowIndex <> 0 OrElse Not DataGridViewUserControl1.IsCurrentCellInEditMode Then Exit Sub
-        If Decimal.TryParse(CStr(e.FormattedValue), value) = False Then
-            MessageBox.Show(My.Resources.paste_invaliddata, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            e.Cancel = True
+        If (e.Context And (DataGridViewDataErrorContexts.Parsing Or DataGridViewDataErrorContexts.Commit)) <> 0 Then
+            MessageBox.Show(My.Resources.input_invaliddata, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
     End Sub
 
-    Private Sub DataGridViewUserControl1_CellParsing(sender As Object, e As DataGridViewCellParsingEventArgs)
-        Dim value As Decimal
-        If Decimal.TryParse(CStr(e.Value), value) Then
-            value = Math.Min(Math.Max(value, ModelSetting.VALUE_MIN(dataType)), ModelSetting.VALUE_MAX(dataType))
-            e.Value = Math.Round(value * Appsetting.MAP_POINTADJUST(dataType)) / Appsetting.MAP_POINTADJUST(dataType)
-            e.ParsingApplied = True
-        End If
+    ' A typed value is clamped to the type's range and rounded to its resolution
+    ' (1 / MAP_POINTADJUST), as the controller stores it.
+    Private Sub DataGridViewUserControl1_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs)
+        If e.RowIndex <> 0 OrElse e.ColumnIndex < 0 Then Exit Sub
+        Dim value As Decimal = CDec(DataGridViewUserControl1.Item(e.ColumnIndex, 0).Value)
+        Dim clamped As Decimal = Math.Min(Math.Max(value, ModelSetting.VALUE_MIN(dataType)), ModelSetting.VALUE_MAX(dataType))
+        clamped = Math.Round(clamped * Appsetting.MAP_POINTADJUST(dataType)) / Appsetting.MAP_POINTADJUST(dataType)
+        If clamped <> value Then DataGridViewUserControl1.Item(e.ColumnIndex, 0).Value = clamped
     End Sub
 
     Private Sub DataGridViewUserControl1_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs)
@@ -507,7 +500,7 @@ Partial Public Class TimingForm
                 sb.Append(row.HeaderCell.Value)
                 For Each cell As DataGridViewCell In row.Cells
                     sb.Append(",")
-                    If cell.Value IsNot Nothing Then sb.Append(CDec(cell.Value).ToString(row.DefaultCellStyle.Format, inv))
+                    If cell.Value IsNot Nothing Then sb.Append(CDec(cell.Value).ToString(cell.InheritedStyle.Format, inv))
                 Next
                 sb.AppendLine()
             Next

@@ -109,4 +109,31 @@ Public Class TimingTests
             frm.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub TypedValueIsClampedAndRoundedAndTextIsRefused()
+        Dim frm As TimingForm = OpenTiming(Enumerable.Repeat(10D, SPDCOLUM(5)).ToArray(), 0D, 0D)
+        Dim g As DataGridView = frm.DataGridViewUserControl1
+        Dim type As Action(Of Integer, String) =
+            Sub(c, text)
+                g.CurrentCell = g.Item(c, 0)
+                g.BeginEdit(True)
+                g.EditingControl.Text = text
+                g.CurrentCell = g.Item(c + 1, 0)
+            End Sub
+        Try
+            type(5, "800")
+            type(6, "12.34")
+            Assert.Equal({720D, 12.3D}, Row0(frm).Skip(5).Take(2))
+            Assert.Equal(720D, frm.maindata(5))
+            Assert.False(frm.saveFlag)
+            Dim seen As List(Of String) = Answering(Sub() type(7, "abc"))
+            Assert.Equal(1, seen.Count)
+            Assert.StartsWith("Error", seen(0))
+            Assert.Equal(10D, Row0(frm)(7))
+        Finally
+            g.CancelEdit()
+            frm.Close()
+        End Try
+    End Sub
 End Class

@@ -298,5 +298,11 @@ Namespace My.Resources
                 Return LoadIcon("ignition_regurer")
             End Get
         End Property
+
+        Friend ReadOnly Property input_invaliddata() As String
+            Get
+                Return Text("input_invaliddata")
+            End Get
+        End Property
     End Module
 End Namespace
