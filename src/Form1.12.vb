@@ -21,6 +21,7 @@ Partial Public Class Form1
         tempmode()
         adjform_init()
         mruList = New CMRmedia.MRUMenu(RecentFilesToolStripMenuItem)
+        restoreRecentFiles()
         panelform = New Form3()
         panelform.MdiParent = Me
         panelform.Location = New Point(panelform_x, panelform_y)

@@ -298,5 +298,23 @@ Namespace My.Resources
                 Return LoadIcon("ignition_regurer")
             End Get
         End Property
+
+        Friend ReadOnly Property file_unknown_type() As String
+            Get
+                Return Text("file_unknown_type")
+            End Get
+        End Property
+
+        Friend ReadOnly Property file_read_error() As String
+            Get
+                Return Text("file_read_error")
+            End Get
+        End Property
+
+        Friend ReadOnly Property file_write_error() As String
+            Get
+                Return Text("file_write_error")
+            End Get
+        End Property
     End Module
 End Namespace

@@ -110,6 +110,16 @@ Namespace My
                 Me("socketNo") = value
             End Set
         End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("")> _
+        Public Property recentFiles() As String
+            Get
+                Return CType(Me("recentFiles"), String)
+            End Get
+            Set(ByVal value As String)
+                Me("recentFiles") = value
+            End Set
+        End Property
     End Class
 
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
