@@ -95,8 +95,9 @@ Partial Public Class Form1
         Dim path As String = o.fullpathname
         If saveAs OrElse path = "" Then
             Dim ext As String = If(TypeOf childFrm Is pumpForm, PUMP_EXT, MAP_EXT(CInt(o.dataType)))
+            Dim label As String = If(TypeOf childFrm Is pumpForm, PUMP_NAME & " data file", MAP_NAME(CInt(o.dataType)) & "MAP data file")
             Dim dialog As New SaveFileDialog
-            dialog.Filter = "ENIGMA data file(*" & ext & ")|*" & ext
+            dialog.Filter = "ENIGMA " & label & "(*" & ext & ")|*" & ext
             dialog.DefaultExt = ext
             dialog.AddExtension = True
             dialog.FileName = o.filename
