@@ -302,6 +302,21 @@ Namespace My.Resources
         Friend ReadOnly Property input_invaliddata() As String
             Get
                 Return Text("input_invaliddata")
+        Friend ReadOnly Property file_unknown_type() As String
+            Get
+                Return Text("file_unknown_type")
+            End Get
+        End Property
+
+        Friend ReadOnly Property file_read_error() As String
+            Get
+                Return Text("file_read_error")
+            End Get
+        End Property
+
+        Friend ReadOnly Property file_write_error() As String
+            Get
+                Return Text("file_write_error")
             End Get
         End Property
     End Module
