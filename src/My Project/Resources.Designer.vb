@@ -302,6 +302,9 @@ Namespace My.Resources
         Friend ReadOnly Property input_invaliddata() As String
             Get
                 Return Text("input_invaliddata")
+            End Get
+        End Property
+
         Friend ReadOnly Property file_unknown_type() As String
             Get
                 Return Text("file_unknown_type")
