@@ -39,13 +39,14 @@ Partial Public Class TableForm
         End If
     End Sub
 
-    ' Opens a helper window as an MDI child of Form1 at its place, or brings the open one forward.
+    ' Opens a helper window as an MDI child of Form1 at its place. The handlers below open a window
+    ' when it is not open yet (or was closed) and bring the open one forward otherwise.
     Private Function showHelper(ByVal frm As Form, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer) As Form
         frm.MdiParent = Me.MdiParent
         frm.StartPosition = FormStartPosition.Manual
         frm.Location = New Point(x, y)
         frm.Size = New Size(w, h)
-        frm.Icon = Me.Icon
+        frm.Icon = DirectCast(FormIcon(dataType), Icon)
         frm.Show()
         Return frm
     End Function
