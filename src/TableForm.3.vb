@@ -320,6 +320,7 @@ Partial Public Class TableForm
 
             'menu save/saveas confgurate
             saveFlag = True
+            Call formTitleSet()
             SaveAsAToolStripMenuItem.Enabled = True
             ' Save needs a path, so a new map with no fullpathname only offers Save As. VB treats
             ' Nothing as equal to "", so a Nothing path also disables Save.

@@ -6,7 +6,7 @@ Partial Public Class TableForm
     ''' <summary>
     ''' スプレッドシートからデータセルへの貼り付け
     ''' </summary>
-    Private Sub PasteVToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) '貼パタ00-01
+    Private Sub PasteVToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PastePToolStripMenuItem.Click, PasteToolStripMenuItem.Click, PasteToolStripMenuItem2.Click, PasteToolStripMenuItem3.Click, PasteToolStripButton.Click '貼パタ00-01
         Dim i, j As Object
         Dim setdata As Decimal 'Decimal型取得実体
         Dim dmy As DataGridView = DataGridViewUserControl1

@@ -5,7 +5,7 @@ Partial Public Class TableForm
     ''' After ValueSet succeeds, a value not yet in the history goes to the top of the combo box and
     ''' of both menus, so the three lists stay aligned by index.
     ''' </summary>
-    Private Sub ValuesetToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ValuesetToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ValuesetToolStripButton.Click
         Dim decVal As Decimal
         Dim Index As Integer
         Dim item_menu As System.Windows.Forms.ToolStripMenuItem
@@ -36,7 +36,7 @@ Partial Public Class TableForm
         End If
     End Sub
 
-    Private Sub ValuSetToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ValuSetToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetValueToolStripMenuItem.Click, ChangeValueToolStripMenuItem.Click, ValueSetToolStripComboBox.SelectedIndexChanged
         Dim decVal As Decimal
 
         ' Applies the combo box's current text, not the text of the menu item clicked.
@@ -320,7 +320,7 @@ Partial Public Class TableForm
         chartForm_PictureBox5_Refresh()
     End Sub
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Dim val As Decimal
         Dim index_table_x, index_table_y As Integer
         Dim index_table_x_old, index_table_y_old As Integer

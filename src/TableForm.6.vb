@@ -36,7 +36,7 @@ Partial Public Class TableForm
             RedoToolStripButton.Enabled = False
         End With
     End Sub
-    Private Sub UndoToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub UndoToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles UndoUToolStripMenuItem.Click, UndoToolStripMenuItem.Click, UndoToolStripButton.Click
         Dim i, j As Integer
         With DataGridViewUserControl1
             For j = 0 To SPDCOLUM(dataType) - 1
@@ -78,7 +78,7 @@ Partial Public Class TableForm
             End If
         End With
     End Sub
-    Private Sub RedoToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub RedoToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles RedoRToolStripMenuItem.Click, RedoToolStripMenuItem.Click, RedoToolStripButton.Click
         Dim i, j As Integer
         With DataGridViewUserControl1
             saveFlag = False
@@ -116,7 +116,7 @@ Partial Public Class TableForm
         DataGridViewUserControl1.CurrentCell = Nothing
     End Sub
 
-    Private Sub InsertLineToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub InsertLineToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles InsertLineToolStripMenuItem.Click
         Dim i, j
         Dim c
         With DataGridViewUserControl1
@@ -155,7 +155,7 @@ Partial Public Class TableForm
             chartForm_PictureBox5_Refresh()
         End With
     End Sub
-    Private Sub DeleteLineToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub DeleteLineToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles DeleteLineToolStripMenuItem.Click
         Dim i, j, c
         With DataGridViewUserControl1
             saveFlag = False
@@ -200,7 +200,7 @@ ReLoop:
             chartForm_PictureBox5_Refresh()
         End With
     End Sub
-    Private Sub InsertColumnToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub InsertColumnToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles InsertColumnToolStripMenuItem.Click
         Dim i, j, c
         With DataGridViewUserControl1
             saveFlag = False

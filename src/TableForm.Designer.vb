@@ -116,6 +116,9 @@ Partial Class TableForm
         '
         resources.ApplyResources(Me.SplitContainer1, "SplitContainer1")
         Me.SplitContainer1.Name = "SplitContainer1"
+        ' It only carries MenuStrip1, whose menus merge into Form1's; Load lays the grid from the
+        ' top under ToolStrip1.
+        Me.SplitContainer1.Visible = False
         '
         'SplitContainer1.Panel1
         '

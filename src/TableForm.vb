@@ -221,5 +221,12 @@ Partial Public Class TableForm
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+        ' TableForm.resx holds texts only, no images, so a toolbar button without an image shows
+        ' its text.
+        For Each item As ToolStripItem In ToolStrip1.Items
+            If item.DisplayStyle = ToolStripItemDisplayStyle.Image And item.Image Is Nothing Then
+                item.DisplayStyle = ToolStripItemDisplayStyle.Text
+            End If
+        Next
     End Sub
 End Class
