@@ -45,10 +45,12 @@ Public Class TableFormTests
         If path.Length = 1 Then item.PerformClick() Else Click(item.DropDownItems, path.Skip(1).ToArray())
     End Sub
 
-    ' A header click as the grid reports it: column -1 is a row header, row -1 a column header.
+    ' A right click on a header, given to the grid as the mouse gives it (column -1: row header).
     Private Shared Sub HeaderClick(ByVal f As TableForm, ByVal col As Integer, ByVal row As Integer)
-        GetType(TableForm).GetMethod("DataGridViewUserControl1_CellMouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f,
-            New Object() {f.DataGridViewUserControl1, New DataGridViewCellMouseEventArgs(col, row, 1, 1, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))})
+        Dim r As Rectangle = f.DataGridViewUserControl1.GetCellDisplayRectangle(col, row, False)
+        GetType(Control).GetMethod("OnMouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.DataGridViewUserControl1,
+            New Object() {New MouseEventArgs(MouseButtons.Right, 1, r.X + 5, r.Y + 5, 0)})
+        Assert.True(If(col < 0, f.ContextMenuStrip3, f.ContextMenuStrip2).Visible)
         f.ContextMenuStrip2.Close()
         f.ContextMenuStrip3.Close()
     End Sub
@@ -163,6 +165,9 @@ Public Class TableFormTests
             f.ValueSetToolStripComboBox.Text = "-60"
             Assert.Contains(Answering(Sub() f.ChangeValueToolStripMenuItem.PerformClick()), Function(s) s.Contains("below the minimum"))
             Assert.Equal(7.5D, Cell(f, 1, 1))
+            SelectCells(f, 2, 2, 2, 2)
+            f.ValueSetToolStripComboBox.SelectedIndex = 0
+            Assert.Equal(7.5D, Cell(f, 2, 2))
         Finally
             f.Close()
         End Try
@@ -228,6 +233,28 @@ Public Class TableFormTests
             f.UndoUToolStripMenuItem.PerformClick()
             Assert.Equal(2.3D, Cell(f, 2, 3))
         Finally
+            f.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TimerMarksTheOperatingPointWhileConnected()
+        Dim f As TableForm = OpenMap(0)
+        Try
+            App().nowrpm = 2000
+            App().nowtps = 500
+            App().commOK = True
+            Dim sw As Stopwatch = Stopwatch.StartNew()
+            While sw.ElapsedMilliseconds < 600
+                Application.DoEvents()
+            End While
+            Assert.Equal(RunHeaderColor(0), f.DataGridViewUserControl1.Columns(2).HeaderCell.Style.BackColor)
+            Assert.Equal(RunHeaderColor(0), f.DataGridViewUserControl1.Rows(10).HeaderCell.Style.BackColor)
+            Assert.Equal(igtocolor(Cell(f, 2, 10), nowColor_saturation, 0), f.DataGridViewUserControl1.Item(2, 10).Style.BackColor)
+        Finally
+            App().commOK = False
+            App().nowrpm = 0
+            App().nowtps = 0
             f.Close()
         End Try
     End Sub
