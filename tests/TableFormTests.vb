@@ -77,6 +77,27 @@ Public Class TableFormTests
     End Sub
 
     <Fact>
+    Public Sub StatusLabelBringsItsWindowForwardAndNewIsForm1s()
+        Dim f As TableForm = OpenMap(3)
+        Dim g As TableForm = OpenMap(1)
+        Try
+            Assert.Same(g, App().ActiveMdiChild)
+            App().StatusStrip1.Items.OfType(Of ToolStripStatusLabel)().Last(Function(l) l.Text = f.MapnameToolStripStatusLabel.Text).PerformClick()
+            Application.DoEvents()
+            Assert.Same(f, App().ActiveMdiChild)
+            Dim asked As Boolean = False
+            Answering(Sub() f.NewToolStripButton.PerformClick(), Function(w)
+                                                                      asked = asked Or TypeOf w Is Form18
+                                                                      Return DialogResult.Cancel
+                                                                  End Function)
+            Assert.True(asked)
+        Finally
+            f.Close()
+            g.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TypedValueMustBeWithinTheLimits()
         Dim f As TableForm = OpenMap(0)
         Try
@@ -91,6 +112,8 @@ Public Class TableFormTests
             Assert.Empty(Answering(Sub() g.EndEdit()))
             Assert.Equal(-12.5D, g.Item(1, 1).Value)
             Assert.EndsWith(" *", f.Text)
+            f.UndoToolStripButton.PerformClick()
+            Assert.Equal(1.1D, Cell(f, 1, 1))
         Finally
             f.Close()
         End Try
