@@ -223,11 +223,14 @@ Partial Class TableForm
         'UndoUToolStripMenuItem
         '
         resources.ApplyResources(Me.UndoUToolStripMenuItem, "UndoUToolStripMenuItem")
+        ' Undo and Redo start off: saveUndoBuffer and the two commands switch them on.
+        Me.UndoUToolStripMenuItem.Enabled = False
         Me.UndoUToolStripMenuItem.Name = "UndoUToolStripMenuItem"
         '
         'RedoRToolStripMenuItem
         '
         resources.ApplyResources(Me.RedoRToolStripMenuItem, "RedoRToolStripMenuItem")
+        Me.RedoRToolStripMenuItem.Enabled = False
         Me.RedoRToolStripMenuItem.Name = "RedoRToolStripMenuItem"
         '
         'ToolStripMenuItem40
@@ -323,11 +326,13 @@ Partial Class TableForm
         'UndoToolStripMenuItem
         '
         resources.ApplyResources(Me.UndoToolStripMenuItem, "UndoToolStripMenuItem")
+        Me.UndoToolStripMenuItem.Enabled = False
         Me.UndoToolStripMenuItem.Name = "UndoToolStripMenuItem"
         '
         'RedoToolStripMenuItem
         '
         resources.ApplyResources(Me.RedoToolStripMenuItem, "RedoToolStripMenuItem")
+        Me.RedoToolStripMenuItem.Enabled = False
         Me.RedoToolStripMenuItem.Name = "RedoToolStripMenuItem"
         '
         'ToolStripMenuItem1
@@ -482,12 +487,14 @@ Partial Class TableForm
         '
         Me.UndoToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
         resources.ApplyResources(Me.UndoToolStripButton, "UndoToolStripButton")
+        Me.UndoToolStripButton.Enabled = False
         Me.UndoToolStripButton.Name = "UndoToolStripButton"
         '
         'RedoToolStripButton
         '
         Me.RedoToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
         resources.ApplyResources(Me.RedoToolStripButton, "RedoToolStripButton")
+        Me.RedoToolStripButton.Enabled = False
         Me.RedoToolStripButton.Name = "RedoToolStripButton"
         '
         'CopyToolStripButton

@@ -247,6 +247,7 @@ Public Class TableFormTests
     Public Sub UndoThenRedo()
         Dim f As TableForm = OpenMap(1)
         Try
+            Assert.False(f.UndoToolStripButton.Enabled Or f.RedoToolStripButton.Enabled)
             SetCell(f, 2, 3, "9")
             f.UndoToolStripButton.PerformClick()
             Assert.Equal(2.3D, Cell(f, 2, 3))
