@@ -131,7 +131,7 @@ Partial Public Class TableForm
         childToolStripStatuslabel.Text = name
     End Sub
 
-    'Form1のステータスバーのラベルからこのウィンドウを前面へ
+    ' A click on this window's label in Form1's status bar brings the window forward.
     Private Sub childToolStripStatuslabel_Click(ByVal sender As Object, ByVal e As EventArgs)
         If Me.WindowState = FormWindowState.Minimized Then
             Me.WindowState = FormWindowState.Normal
