@@ -116,6 +116,9 @@ Partial Class TableForm
         '
         resources.ApplyResources(Me.SplitContainer1, "SplitContainer1")
         Me.SplitContainer1.Name = "SplitContainer1"
+        ' It only carries MenuStrip1, whose menus merge into Form1's; Load lays the grid from the
+        ' top under ToolStrip1.
+        Me.SplitContainer1.Visible = False
         '
         'SplitContainer1.Panel1
         '
@@ -220,11 +223,14 @@ Partial Class TableForm
         'UndoUToolStripMenuItem
         '
         resources.ApplyResources(Me.UndoUToolStripMenuItem, "UndoUToolStripMenuItem")
+        ' Undo and Redo start off: saveUndoBuffer and the two commands switch them on.
+        Me.UndoUToolStripMenuItem.Enabled = False
         Me.UndoUToolStripMenuItem.Name = "UndoUToolStripMenuItem"
         '
         'RedoRToolStripMenuItem
         '
         resources.ApplyResources(Me.RedoRToolStripMenuItem, "RedoRToolStripMenuItem")
+        Me.RedoRToolStripMenuItem.Enabled = False
         Me.RedoRToolStripMenuItem.Name = "RedoRToolStripMenuItem"
         '
         'ToolStripMenuItem40
@@ -320,11 +326,13 @@ Partial Class TableForm
         'UndoToolStripMenuItem
         '
         resources.ApplyResources(Me.UndoToolStripMenuItem, "UndoToolStripMenuItem")
+        Me.UndoToolStripMenuItem.Enabled = False
         Me.UndoToolStripMenuItem.Name = "UndoToolStripMenuItem"
         '
         'RedoToolStripMenuItem
         '
         resources.ApplyResources(Me.RedoToolStripMenuItem, "RedoToolStripMenuItem")
+        Me.RedoToolStripMenuItem.Enabled = False
         Me.RedoToolStripMenuItem.Name = "RedoToolStripMenuItem"
         '
         'ToolStripMenuItem1
@@ -479,12 +487,14 @@ Partial Class TableForm
         '
         Me.UndoToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
         resources.ApplyResources(Me.UndoToolStripButton, "UndoToolStripButton")
+        Me.UndoToolStripButton.Enabled = False
         Me.UndoToolStripButton.Name = "UndoToolStripButton"
         '
         'RedoToolStripButton
         '
         Me.RedoToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
         resources.ApplyResources(Me.RedoToolStripButton, "RedoToolStripButton")
+        Me.RedoToolStripButton.Enabled = False
         Me.RedoToolStripButton.Name = "RedoToolStripButton"
         '
         'CopyToolStripButton
