@@ -30,6 +30,21 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
+    ''' Merges the active editor's menus (File, Edit, View, controller: MergeAction MatchOnly) into
+    ''' the main menu, which Mono's MDI does not do by itself; the editor's own strip is hidden.
+    ''' </summary>
+    Private Sub Form1_MdiChildActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MdiChildActivate
+        If mergedMenu IsNot Nothing Then ToolStripManager.RevertMerge(MenuStrip1, mergedMenu)
+        mergedMenu = Nothing
+        If ActiveMdiChild IsNot Nothing AndAlso ActiveMdiChild.MainMenuStrip IsNot Nothing Then
+            mergedMenu = ActiveMdiChild.MainMenuStrip
+            ToolStripManager.Merge(mergedMenu, MenuStrip1)
+            mergedMenu.Visible = False
+        End If
+    End Sub
+    Private mergedMenu As MenuStrip
+
+    ''' <summary>
     ''' Sets the default window places: the map editor at the top left, its chart to its right,
     ''' the sub table windows below it, and the status panel at the right edge.
     ''' </summary>
@@ -42,14 +57,14 @@ Partial Public Class Form1
             graphForm_w(dtype) = 360
             graphForm_h(dtype) = 300
             subForm_y(dtype) = tableForm_h(dtype)
-            subForm_h(dtype) = 130
+            subForm_h(dtype) = 110
             subForm2_y(dtype) = tableForm_h(dtype) + If(ModelSetting.SUBFORM_FLAG(dtype) Or ModelSetting.SUBFORM3_FLAG(dtype), subForm_h(dtype), 0)
-            subForm2_h(dtype) = 130
+            subForm2_h(dtype) = 110
         Next
         panelform_w = 220
         panelform_h = 330
         panelform_x = Math.Max(0, ClientSize.Width - panelform_w - 10)
-        panelform_y = 0
+        panelform_y = graphForm_h(0) + 5
     End Sub
 
     Private Sub ConnectToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ConnectToolStripMenuItem.Click

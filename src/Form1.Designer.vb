@@ -172,7 +172,7 @@ Partial Class Form1
         Me.StatusStrip1.Name = "StatusStrip1"
         Me.Timer1.Interval = 200
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(1200, 800)
+        Me.ClientSize = New System.Drawing.Size(1260, 880)
         Me.Controls.Add(Me.StatusStrip1)
         Me.Controls.Add(Me.ToolStrip1)
         Me.Controls.Add(Me.MenuStrip1)

@@ -204,7 +204,7 @@ Public Class TableFormTests
             Click(f.IncreaseToolStripDropDownButton.DropDownItems, "+5")
             Assert.Equal(50D, Cell(f, 0, 0))
             SetCell(f, 0, 0, "-48")
-            Click(f.EditEToolStripMenuItem.DropDownItems, "Decrease", "-5")
+            Click(App().EditToolStripMenuItem.DropDownItems, "Decrease", "-5")
             Assert.Equal(-50D, Cell(f, 0, 0))
             SetCell(f, 0, 0, "30")
             Click(f.ContextMenuStrip1.Items, "Magnification", "x2")
