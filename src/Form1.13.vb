@@ -159,7 +159,7 @@ Partial Public Class Form1
         o.savedate = savedate
         o.fullpathname = path
         o.filename = System.IO.Path.GetFileName(path)
-        If TypeOf childFrm Is TableForm OrElse TypeOf childFrm Is TimingForm Then o.saveFlag = True
+        o.saveFlag = True
         mruList.AddItem(path)
         rememberRecentFiles()
         Return True

@@ -174,12 +174,12 @@ Public Class TempForm
 
     Private Sub SaveSToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SaveSToolStripMenuItem.Click, SaveToolStripButton.Click
         DataGridView1.EndEdit()
-        If Form1.SaveMapFile(Me, False) Then saveFlag = True : formTitleSet()
+        If Form1.SaveMapFile(Me, False) Then formTitleSet()
     End Sub
 
     Private Sub SaveAsAToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SaveAsAToolStripMenuItem.Click
         DataGridView1.EndEdit()
-        If Form1.SaveMapFile(Me, True) Then saveFlag = True : formTitleSet()
+        If Form1.SaveMapFile(Me, True) Then formTitleSet()
     End Sub
 
     Private Sub CloseCToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CloseCToolStripMenuItem.Click

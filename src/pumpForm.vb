@@ -174,10 +174,7 @@ Public Class pumpForm
     End Sub
 
     Private Sub Save_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SaveSToolStripMenuItem.Click, SaveAsAToolStripMenuItem.Click
-        If Form1.SaveMapFile(Me, sender Is SaveAsAToolStripMenuItem) Then
-            saveFlag = True
-            titleSet()
-        End If
+        If Form1.SaveMapFile(Me, sender Is SaveAsAToolStripMenuItem) Then titleSet()
     End Sub
 
     Private Sub CloseCToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CloseCToolStripMenuItem.Click
