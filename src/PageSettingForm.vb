@@ -45,4 +45,46 @@ Public Class PageSettingForm
         CancelButton = Cancel_Button
         Controls.AddRange(New Control() {LandscapeCheckBox, OK_Button, Cancel_Button})
     End Sub
+
+    ''' <summary>Edits the page setting of an editor's document and keeps it in My.Settings.</summary>
+    Public Shared Sub EditPageSetting(ByVal pd As System.Drawing.Printing.PrintDocument)
+        Dim dlg As New PageSettingForm(New System.Drawing.Printing.Margins(My.Settings.printMarginLeft, My.Settings.printMarginRight, My.Settings.printMarginTop, My.Settings.printMarginBottom), My.Settings.printLandscape)
+        If dlg.ShowDialog() = DialogResult.OK Then
+            pd.DefaultPageSettings.Margins = dlg.margins
+            pd.DefaultPageSettings.Landscape = dlg.landscape
+            My.Settings.printMarginLeft = dlg.margins.Left
+            My.Settings.printMarginRight = dlg.margins.Right
+            My.Settings.printMarginTop = dlg.margins.Top
+            My.Settings.printMarginBottom = dlg.margins.Bottom
+            My.Settings.printLandscape = dlg.landscape
+            My.Settings.Save()
+        End If
+        dlg.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Shows an editor's page: the print preview where a printer is installed; else (the preview
+    ''' dialog needs one, and no printer gives the paper size) the page as drawPage draws it on A4
+    ''' paper, at 1/100 inch per pixel, in a plain window.
+    ''' </summary>
+    Public Shared Sub Preview(ByVal title As String, ByVal pd As System.Drawing.Printing.PrintDocument, ByVal drawPage As Action(Of Object, System.Drawing.Printing.PrintPageEventArgs))
+        Dim dlg As Form
+        If pd.PrinterSettings.IsValid Then
+            dlg = New PrintPreviewDialog With {.Document = pd}
+        Else
+            Dim paper As New Rectangle(0, 0, 827, 1169)
+            If My.Settings.printLandscape Then paper.Size = New Size(paper.Height, paper.Width)
+            Dim bmp As New Bitmap(paper.Width, paper.Height)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.Clear(Color.White)
+                Dim m As New System.Drawing.Printing.Margins(My.Settings.printMarginLeft, My.Settings.printMarginRight, My.Settings.printMarginTop, My.Settings.printMarginBottom)
+                drawPage(pd, New System.Drawing.Printing.PrintPageEventArgs(g, New Rectangle(m.Left, m.Top, paper.Width - m.Left - m.Right, paper.Height - m.Top - m.Bottom), paper, pd.DefaultPageSettings))
+            End Using
+            dlg = New Form With {.Text = title, .ShowInTaskbar = False, .StartPosition = FormStartPosition.CenterParent}
+            dlg.Controls.Add(New PictureBox With {.Image = bmp, .SizeMode = PictureBoxSizeMode.Zoom, .Dock = DockStyle.Fill, .BackColor = Color.Gray})
+        End If
+        dlg.Size = New Size(700, 800)
+        dlg.ShowDialog()
+        dlg.Dispose()
+    End Sub
 End Class

@@ -206,48 +206,11 @@ Partial Public Class TableForm
         If dlg.ShowDialog() = DialogResult.OK Then pd.Print()
         dlg.Dispose()
     End Sub
-    ''' <summary>
-    ''' Shows the page in the print preview; with no printer installed (the preview dialog needs
-    ''' one), the page is drawn on an image of the paper instead and shown in a plain window.
-    ''' </summary>
     Private Sub PreviewVToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PreviewVToolStripMenuItem.Click
-        Dim dlg As Form
-        If pd.PrinterSettings.IsValid Then
-            dlg = New PrintPreviewDialog With {.Document = pd}
-        Else
-            dlg = New Form With {.Text = Text, .ShowInTaskbar = False, .StartPosition = FormStartPosition.CenterParent}
-            dlg.Controls.Add(New PictureBox With {.Image = previewPage(), .SizeMode = PictureBoxSizeMode.Zoom, .Dock = DockStyle.Fill, .BackColor = Color.Gray})
-        End If
-        dlg.Size = New Size(700, 800)
-        dlg.ShowDialog()
-        dlg.Dispose()
+        PageSettingForm.Preview(Text, pd, AddressOf pd_PrintPage)
     End Sub
-    ' The page as pd_PrintPage draws it on A4 paper (no printer gives the paper size), at 1/100
-    ' inch per pixel.
-    Private Function previewPage() As Bitmap
-        Dim paper As New Rectangle(0, 0, 827, 1169)
-        If My.Settings.printLandscape Then paper.Size = New Size(paper.Height, paper.Width)
-        Dim bmp As New Bitmap(paper.Width, paper.Height)
-        Using g As Graphics = Graphics.FromImage(bmp)
-            g.Clear(Color.White)
-            Dim m As New System.Drawing.Printing.Margins(My.Settings.printMarginLeft, My.Settings.printMarginRight, My.Settings.printMarginTop, My.Settings.printMarginBottom)
-            pd_PrintPage(pd, New System.Drawing.Printing.PrintPageEventArgs(g, New Rectangle(m.Left, m.Top, paper.Width - m.Left - m.Right, paper.Height - m.Top - m.Bottom), paper, pd.DefaultPageSettings))
-        End Using
-        Return bmp
-    End Function
     Private Sub PageSettingUToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PageSettingUToolStripMenuItem.Click
-        Dim dlg As New PageSettingForm(New System.Drawing.Printing.Margins(My.Settings.printMarginLeft, My.Settings.printMarginRight, My.Settings.printMarginTop, My.Settings.printMarginBottom), My.Settings.printLandscape)
-        If dlg.ShowDialog() = DialogResult.OK Then
-            pd.DefaultPageSettings.Margins = dlg.margins
-            pd.DefaultPageSettings.Landscape = dlg.landscape
-            My.Settings.printMarginLeft = dlg.margins.Left
-            My.Settings.printMarginRight = dlg.margins.Right
-            My.Settings.printMarginTop = dlg.margins.Top
-            My.Settings.printMarginBottom = dlg.margins.Bottom
-            My.Settings.printLandscape = dlg.landscape
-            My.Settings.Save()
-        End If
-        dlg.Dispose()
+        PageSettingForm.EditPageSetting(pd)
     End Sub
 
     Private Sub ExportCSVToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ExportCSVToolStripMenuItem.Click

@@ -521,26 +521,11 @@ Partial Public Class TimingForm
     End Sub
 
     Private Sub PageSettingUToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PageSettingUToolStripMenuItem.Click
-        Dim dlg As New PageSetupDialog
-        dlg.Document = pd
-        If dlg.ShowDialog() = DialogResult.OK Then
-            With pd.DefaultPageSettings
-                My.Settings.printMarginLeft = .Margins.Left
-                My.Settings.printMarginRight = .Margins.Right
-                My.Settings.printMarginTop = .Margins.Top
-                My.Settings.printMarginBottom = .Margins.Bottom
-                My.Settings.printLandscape = .Landscape
-            End With
-            My.Settings.Save()
-        End If
-        dlg.Dispose()
+        PageSettingForm.EditPageSetting(pd)
     End Sub
 
     Private Sub PreviewVToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PreviewVToolStripMenuItem.Click
-        Dim dlg As New PrintPreviewDialog
-        dlg.Document = pd
-        dlg.ShowDialog()
-        dlg.Dispose()
+        PageSettingForm.Preview(Text, pd, AddressOf pd_PrintPage)
     End Sub
 
     Private Sub PrintPToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PrintPToolStripMenuItem.Click
