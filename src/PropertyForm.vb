@@ -52,4 +52,30 @@ Public Class PropertyForm
         CancelButton = Cancel_Button
         Controls.AddRange(New Control() {VersionTextBox, ModelTextBox, CommentTextBox, OK_Button, Cancel_Button})
     End Sub
+
+    ''' <summary>Shows a map editor's type, file, dates, version, model and comment.</summary>
+    Public Shared Sub ShowInfo(ByVal editor As Object)
+        MessageBox.Show("Type: " & editor.typestring & vbLf & "File: " & editor.fullpathname & vbLf & "Write date: " & editor.writedate & vbLf & "Save date: " & editor.savedate & vbLf &
+                        "Version: " & editor.version & vbLf & "Model: " & editor.model & vbLf & "Comment: " & editor.comment, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
+    End Sub
+
+    ''' <summary>
+    ''' Lets the user edit a map editor's version, model and comment (the fields written to the
+    ''' controller). True when one of them changed; the editor then has unsaved changes.
+    ''' </summary>
+    Public Shared Function EditProperties(ByVal editor As Object) As Boolean
+        Dim changed As Boolean = False
+        Dim dlg As New PropertyForm(editor.typestring, editor.fullpathname, editor.writedate, editor.savedate, editor.version, editor.model, editor.comment)
+        If dlg.ShowDialog() = DialogResult.OK Then
+            If dlg.version <> editor.version Or dlg.model <> editor.model Or dlg.comment <> editor.comment Then
+                editor.version = dlg.version
+                editor.model = dlg.model
+                editor.comment = dlg.comment
+                editor.saveFlag = False
+                changed = True
+            End If
+        End If
+        dlg.Dispose()
+        Return changed
+    End Function
 End Class

@@ -240,22 +240,9 @@ Partial Public Class TableForm
     End Sub
 
     Private Sub InfoToolStripButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles InfoToolStripButton.Click
-        MessageBox.Show("Type: " & typestring & vbLf & "File: " & fullpathname & vbLf & "Write date: " & writedate & vbLf & "Save date: " & savedate & vbLf &
-                        "Version: " & version & vbLf & "Model: " & model & vbLf & "Comment: " & comment, My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        PropertyForm.ShowInfo(Me)
     End Sub
-
-    ' Property: the texts written to the controller (version, model, comment) are edited here.
     Private Sub PropertyPToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PropertyPToolStripMenuItem.Click
-        Dim dlg As New PropertyForm(typestring, fullpathname, writedate, savedate, version, model, comment)
-        If dlg.ShowDialog() = DialogResult.OK Then
-            If dlg.version <> version Or dlg.model <> model Or dlg.comment <> comment Then
-                version = dlg.version
-                model = dlg.model
-                comment = dlg.comment
-                saveFlag = False
-                Call formTitleSet()
-            End If
-        End If
-        dlg.Dispose()
+        If PropertyForm.EditProperties(Me) Then Call formTitleSet()
     End Sub
 End Class

@@ -409,7 +409,7 @@ Partial Public Class TimingForm
         End If
     End Sub
 
-    Private Sub ValuSetToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ValuSetToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SetValueToolStripMenuItem.Click, ChangeValueToolStripMenuItem.Click, ValueSetToolStripComboBox.SelectedIndexChanged
         Dim number As Decimal
         ' Applies whatever is currently in the combo box text, not the caption of the menu item
         ' that was clicked.

@@ -467,6 +467,14 @@ Partial Public Class TimingForm
         Me.Close()
     End Sub
 
+    Private Sub InfoToolStripButton_Click(sender As Object, e As EventArgs) Handles InfoToolStripButton.Click
+        PropertyForm.ShowInfo(Me)
+    End Sub
+
+    Private Sub PropertyPToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PropertyPToolStripMenuItem.Click
+        If PropertyForm.EditProperties(Me) Then Call formTitleSet()
+    End Sub
+
     Private Sub SaveSToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaveSToolStripMenuItem.Click, SaveToolStripButton.Click
         If Form1.SaveMapFile(Me, False) = True Then Call formTitleSet()
     End Sub
