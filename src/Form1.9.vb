@@ -213,35 +213,35 @@ Partial Public Class Form1
         Loop
         If commBusy = True Then
             MessageBox.Show(My.Resources.comm_err_timeout, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Return False
+            Return modeWriteFailed()
         End If
 
         ' The mode is sent as four hex digits, so mode 3 becomes "m01:0003" when socketNo is 1.
         wDATA = "m" + socketNo.ToString("D2") + ":" + Strings.Right("000" + Hex(mode), 4) 'channel,2byte-mode
         dLen = Len(wDATA)
         If write_read_comm(10) = False Then
-            Return False
+            Return modeWriteFailed()
         End If
 
         ' 通信バッファチェック
-        If bRet = False Then Return False
+        If bRet = False Then Return modeWriteFailed()
         If (rDATA(0) = Asc("E") And rDATA(1) = Asc("1")) Then
             MessageBox.Show(String.Format(My.Resources.comm_socket_used, "Semi-Full"), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Return False
+            Return modeWriteFailed()
         End If
         If (rDATA(0) = Asc("E") And rDATA(1) = Asc("2")) Then
             MessageBox.Show(My.Resources.comm_failure_send, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Return False
+            Return modeWriteFailed()
         End If
         If rLen <> 10 Then
             MessageBox.Show(My.Resources.comm_failure_length + Chr(10) + "DATA:" + Encoding.GetEncoding(932).GetString(rDATA) + Chr(10) + Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Return False
+            Return modeWriteFailed()
         End If
         ' The reply is "M", four hex digits for the current mode, ",", then four hex digits for
         ' the EEPROM mode. "M0003,0001" gives nowMode 3 and EEPROMMode 1.
         If rDATA(0) <> Asc("M") Or rDATA(5) <> Asc(",") Then
             MessageBox.Show(My.Resources.comm_failure_format + Chr(10) + "DATA:" + Encoding.GetEncoding(932).GetString(rDATA) + Chr(10) + Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Return False
+            Return modeWriteFailed()
         End If
 
         nowMode = 0
@@ -252,7 +252,7 @@ Partial Public Class Form1
                 nowMode = nowMode * &H10 + Convert.ToInt32(Chr(rDATA(i)), 16)
             Else
                 MessageBox.Show(My.Resources.comm_failure_char + Chr(10) + "Colum:" & i & Chr(10) + "DATA:" + Encoding.GetEncoding(932).GetString(rDATA) + Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Return False
+                Return modeWriteFailed()
             End If
         Next i
 
@@ -262,7 +262,7 @@ Partial Public Class Form1
                 EEPROMMode = EEPROMMode * &H10 + Convert.ToInt32(Chr(rDATA(i)), 16)
             Else
                 MessageBox.Show(My.Resources.comm_failure_char + Chr(10) + "Colum:" & i & Chr(10) + "DATA:" + Encoding.GetEncoding(932).GetString(rDATA) + Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Return False
+                Return modeWriteFailed()
             End If
         Next i
 
@@ -270,6 +270,13 @@ Partial Public Class Form1
         Application.UseWaitCursor = False
 
         Return True
+    End Function
+
+    ' A failed mode write frees the link for Timer1's polling again, as a finished one does.
+    Private Function modeWriteFailed() As Boolean
+        commUse = False
+        Application.UseWaitCursor = False
+        Return False
     End Function
 
     Public Function write_read_comm(ByVal receivelen As Integer)

@@ -82,6 +82,17 @@ Public Class LinkTests
     End Sub
 
     <Fact>
+    Public Sub AFailedModeWriteLeavesTheLinkFreeForPolling()
+        Dim f As Form1 = App()
+        Dim unit As ControllerStandIn = ConnectTo("LINK8")
+        unit.SocketInUse = True
+        Answering(Sub() Assert.False(f.writeMode(1)))
+        unit.SocketInUse = False
+        Assert.False(f.commUse)
+        f.Disconnect()
+    End Sub
+
+    <Fact>
     Public Sub ASilentLinkIsReportedAndDisconnects()
         Dim f As Form1 = App()
         Dim unit As ControllerStandIn = ConnectTo("LINK5")
