@@ -97,7 +97,7 @@ Partial Public Class Form1
             Dim ext As String = If(TypeOf childFrm Is pumpForm, PUMP_EXT, MAP_EXT(CInt(o.dataType)))
             Dim label As String = If(TypeOf childFrm Is pumpForm, PUMP_NAME & " data file", MAP_NAME(CInt(o.dataType)) & "MAP data file")
             Dim dialog As New SaveFileDialog
-            dialog.Filter = "ENIGMA " & label & "(*" & ext & ")|*" & ext
+            dialog.Filter = label & "(*" & ext & ")|*" & ext
             dialog.DefaultExt = ext
             dialog.AddExtension = True
             dialog.FileName = o.filename

@@ -26,7 +26,7 @@ Partial Public Class Form1
     ''' Offers the ignition map the Open dialog offers for the current mode: type 2 when appMode
     ''' is True, type 3 when it is False. Runs each time the controller menu opens.
     ''' </summary>
-    Private Sub ReadItems_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles EnigmaToolStripMenuItem.DropDownOpening
+    Private Sub ReadItems_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles ControllerToolStripMenuItem.DropDownOpening
         ReadIgnitionToolStripMenuItem.Visible = appMode
         ReadIgnitionAdjToolStripMenuItem.Visible = Not appMode
     End Sub

@@ -24,7 +24,7 @@ Partial Class Form1
     Friend WithEvents RecentFilesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EditToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ViewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents EnigmaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ControllerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ReadInjectionAdjToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReadInjectionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -64,7 +64,7 @@ Partial Class Form1
         Me.ViewToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CelsiusToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FahrenheitToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.EnigmaToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ControllerToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ConnectToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.DisconnectToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
@@ -140,9 +140,9 @@ Partial Class Form1
         Me.ReplacerSettingToolStripMenuItem.Text = "R&eplacer setting..."
         Me.IgnitionModeSettingToolStripMenuItem.Name = "IgnitionModeSettingToolStripMenuItem"
         Me.IgnitionModeSettingToolStripMenuItem.Text = "&Ignition mode setting..."
-        Me.EnigmaToolStripMenuItem.Name = "EnigmaToolStripMenuItem"
-        Me.EnigmaToolStripMenuItem.Text = "Semi-Full (&N)"
-        Me.EnigmaToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ConnectToolStripMenuItem, Me.DisconnectToolStripMenuItem, Me.ToolStripSeparator1, Me.ReadInjectionAdjToolStripMenuItem, Me.ReadInjectionToolStripMenuItem, Me.ReadIgnitionToolStripMenuItem, Me.ReadIgnitionAdjToolStripMenuItem, Me.ReadIgnitionLimitToolStripMenuItem, Me.ReadTimingToolStripMenuItem, Me.ReadPumpToolStripMenuItem, Me.ToolStripSeparator2, Me.MapConfirmToolStripMenuItem, Me.TPSSettingToolStripMenuItem, Me.RevLimitToolStripMenuItem, Me.TestToolStripMenuItem, Me.ReplacerSettingToolStripMenuItem, Me.IgnitionModeSettingToolStripMenuItem})
+        Me.ControllerToolStripMenuItem.Name = "ControllerToolStripMenuItem"
+        Me.ControllerToolStripMenuItem.Text = "Semi-Full (&N)"
+        Me.ControllerToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ConnectToolStripMenuItem, Me.DisconnectToolStripMenuItem, Me.ToolStripSeparator1, Me.ReadInjectionAdjToolStripMenuItem, Me.ReadInjectionToolStripMenuItem, Me.ReadIgnitionToolStripMenuItem, Me.ReadIgnitionAdjToolStripMenuItem, Me.ReadIgnitionLimitToolStripMenuItem, Me.ReadTimingToolStripMenuItem, Me.ReadPumpToolStripMenuItem, Me.ToolStripSeparator2, Me.MapConfirmToolStripMenuItem, Me.TPSSettingToolStripMenuItem, Me.RevLimitToolStripMenuItem, Me.TestToolStripMenuItem, Me.ReplacerSettingToolStripMenuItem, Me.IgnitionModeSettingToolStripMenuItem})
         Me.CascadeToolStripMenuItem.Name = "CascadeToolStripMenuItem"
         Me.CascadeToolStripMenuItem.Text = "&Cascade"
         Me.HorizontalToolStripMenuItem.Name = "HorizontalToolStripMenuItem"
@@ -157,7 +157,7 @@ Partial Class Form1
         Me.CelsiusToolStripMenuItem.CheckOnClick = False
         Me.DisconnectToolStripMenuItem.Enabled = False
         Me.RecentFilesToolStripMenuItem.Enabled = False
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileToolStripMenuItem, Me.EditToolStripMenuItem, Me.ViewToolStripMenuItem, Me.EnigmaToolStripMenuItem, Me.WindowToolStripMenuItem})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileToolStripMenuItem, Me.EditToolStripMenuItem, Me.ViewToolStripMenuItem, Me.ControllerToolStripMenuItem, Me.WindowToolStripMenuItem})
         Me.MenuStrip1.MdiWindowListItem = Me.WindowToolStripMenuItem
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.ConnectToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text

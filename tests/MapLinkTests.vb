@@ -26,7 +26,7 @@ Public Class MapLinkTests
         Next
         Dim f As New TableForm With {.MdiParent = App(), .maindata = main, .subdata = s1, .subdata2 = s2, .subdata3 = s3,
             .dataType = dtype, .typestring = DATATYPE_CONST(dtype), .filename = "map" & dtype & MAP_EXT(dtype), .fullpathname = "",
-            .writedate = "", .savedate = "", .version = "v1.2", .model = "JB02 ß", .comment = "test comment " & dtype}
+            .writedate = "", .savedate = "", .version = "v1.2", .model = "M1 ß", .comment = "test comment " & dtype}
         f.Show()
         Return f
     End Function
@@ -86,9 +86,9 @@ Public Class MapLinkTests
         Dim was As Boolean = f.appMode
         For Each mode As Boolean In {True, False}
             f.appMode = mode
-            f.EnigmaToolStripMenuItem.ShowDropDown()
+            f.ControllerToolStripMenuItem.ShowDropDown()
             Assert.Equal({mode, Not mode}, {f.ReadIgnitionToolStripMenuItem.Available, f.ReadIgnitionAdjToolStripMenuItem.Available})
-            f.EnigmaToolStripMenuItem.HideDropDown()
+            f.ControllerToolStripMenuItem.HideDropDown()
         Next
         f.appMode = was
     End Sub

@@ -10,7 +10,7 @@ Public Class PumpTests
         Next
         Dim f As New pumpForm With {.MdiParent = App(), .pumpdata = pump, .enrichdata = enrich, .accelpumpSwitch = True, .accelpumpBetween = 2.5D,
             .enrichSwitch = True, .datatype = "ACCELPUMP", .filename = "p1.apm", .fullpathname = "", .writedate = "", .savedate = "", .version = "V 1.0",
-            .model = "JB02", .comment = "pump comment"}
+            .model = "M1", .comment = "pump comment"}
         f.Show()
         Return f
     End Function
@@ -45,7 +45,7 @@ Public Class PumpTests
         Next
         Assert.True(r.accelpumpSwitch And r.enrichSwitch)
         Assert.Equal(2.5D, r.accelpumpBetween)
-        Assert.Equal({"ACCELPUMP", "p1.apm", "V 1.0", "JB02", "pump comment", f.writedate}, {r.datatype, r.filename, r.version, r.model, r.comment, r.writedate})
+        Assert.Equal({"ACCELPUMP", "p1.apm", "V 1.0", "M1", "pump comment", f.writedate}, {r.datatype, r.filename, r.version, r.model, r.comment, r.writedate})
     End Sub
 
     <Fact>

@@ -17,7 +17,7 @@ Public Class TempTests
         t.writedate = ""
         t.savedate = ""
         t.version = "v1.0"
-        t.model = "JB02"
+        t.model = "M1"
         t.comment = "test " & dtype
         t.Show()
         Return t
