@@ -95,9 +95,9 @@ Public Class ToolsTests
         Dim hadReplacer As Boolean = Settings().hasReplacer
         Settings().hasReplacer = True
         Dim texts As New List(Of String)
-        Open(Of Form6)(f.TPSSettingToolStripMenuItem, Sub(w) texts.AddRange({w.TpsLabel.Text, w.RateLabel.Text}))
-        Open(Of Form8)(f.RevLimitToolStripMenuItem, Sub(w) texts.AddRange({w.RpmLabel.Text, w.RevLimitLabel.Text}))
-        Open(Of Form22)(f.ReplacerSettingToolStripMenuItem, Sub(w) texts.AddRange({w.InjecterLabel.Text, w.DwellLabel.Text, w.IgniterLabel.Text}))
+        Open(Of Form6)(f.TPSSettingToolStripMenuItem, Sub(w) texts.AddRange({w.ValueLabels(0).Text, w.ValueLabels(1).Text}))
+        Open(Of Form8)(f.RevLimitToolStripMenuItem, Sub(w) texts.AddRange({w.ValueLabels(0).Text, w.ValueLabels(1).Text}))
+        Open(Of Form22)(f.ReplacerSettingToolStripMenuItem, Sub(w) texts.AddRange({w.ValueLabels(0).Text, w.ValueLabels(1).Text, w.ValueLabels(2).Text}))
         Settings().hasReplacer = hadReplacer
         f.Disconnect()
         Assert.Equal({"Throttle position: 50.5 %", "Adapted throttle: 100.0 %", "Engine speed: 8000 rpm", "Rev limit: 12000 rpm",
