@@ -39,45 +39,33 @@ Partial Public Class TableForm
         End If
     End Sub
 
-    ' Opens a helper window as an MDI child of Form1 at its place. The handlers below open a window
-    ' when it is not open yet (or was closed) and bring the open one forward otherwise.
-    Private Function showHelper(ByVal frm As Form, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer) As Form
+    ' Opens a helper window as an MDI child of Form1 at its place when it is not open yet (or was
+    ' closed), and brings the open one forward otherwise.
+    Private Sub showHelper(Of T As Form)(ByRef frm As T, ByVal create As Func(Of T), ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer)
+        If frm IsNot Nothing AndAlso Not frm.IsDisposed Then
+            frm.Activate()
+            Return
+        End If
+        frm = create()
         frm.MdiParent = Me.MdiParent
         frm.StartPosition = FormStartPosition.Manual
         frm.Location = New Point(x, y)
         frm.Size = New Size(w, h)
         frm.Icon = DirectCast(FormIcon(dataType), Icon)
         frm.Show()
-        Return frm
-    End Function
+    End Sub
 
     Private Sub GraphToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles GraphToolStripMenuItem.Click, GraphToolStripButton.Click
-        If frmMDIchart Is Nothing OrElse frmMDIchart.IsDisposed Then
-            frmMDIchart = showHelper(New ChartForm(Me), chartForm_x, chartForm_y, chartForm_w, chartForm_h)
-        Else
-            frmMDIchart.Activate()
-        End If
+        showHelper(frmMDIchart, Function() New ChartForm(Me), chartForm_x, chartForm_y, chartForm_w, chartForm_h)
     End Sub
     Private Sub DwellToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DwellToolStripMenuItem.Click, DwellToolStripButton.Click
-        If frmMDIdwell Is Nothing OrElse frmMDIdwell.IsDisposed Then
-            frmMDIdwell = showHelper(New dwellForm(Me), dwellForm_x, dwellForm_y, dwellForm_w, dwellForm_h)
-        Else
-            frmMDIdwell.Activate()
-        End If
+        showHelper(frmMDIdwell, Function() New dwellForm(Me), dwellForm_x, dwellForm_y, dwellForm_w, dwellForm_h)
     End Sub
     Private Sub Subform2ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Subform2ToolStripMenuItem.Click, Subform2ToolStripButton.Click
-        If frmMDIsubform2 Is Nothing OrElse frmMDIsubform2.IsDisposed Then
-            frmMDIsubform2 = showHelper(New Form16(Me), subForm2_x, subForm2_y, subForm2_w, subForm2_h)
-        Else
-            frmMDIsubform2.Activate()
-        End If
+        showHelper(frmMDIsubform2, Function() New Form16(Me), subForm2_x, subForm2_y, subForm2_w, subForm2_h)
     End Sub
     Private Sub Subform3ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Subform3ToolStripMenuItem.Click, Subform3ToolStripButton.Click
-        If frmMDIsubform3 Is Nothing OrElse frmMDIsubform3.IsDisposed Then
-            frmMDIsubform3 = showHelper(New Form26(Me), subForm3_x, subForm3_y, subForm3_w, subForm3_h)
-        Else
-            frmMDIsubform3.Activate()
-        End If
+        showHelper(frmMDIsubform3, Function() New Form26(Me), subForm3_x, subForm3_y, subForm3_w, subForm3_h)
     End Sub
 
     ' Zoom: zoom_size steps of 10% from the font size 10 the grid starts with.
