@@ -36,12 +36,13 @@ Partial Public Class TableForm
         End If
     End Sub
 
-    Private Sub ValuSetToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetValueToolStripMenuItem.Click, ChangeValueToolStripMenuItem.Click, ValueSetToolStripComboBox.SelectedIndexChanged
+    Private Sub ValuSetToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ValueSetToolStripComboBox.SelectedIndexChanged
         Dim decVal As Decimal
+        ' A history entry applies its own text; the combo box applies the value picked in it.
+        Dim valText As String = If(TypeOf sender Is ToolStripMenuItem, CType(sender, ToolStripMenuItem).Text, ValueSetToolStripComboBox.Text)
 
-        ' Applies the combo box's current text, not the text of the menu item clicked.
-        If ((ValueSetToolStripComboBox.Text <> "") And (Decimal.TryParse(ValueSetToolStripComboBox.Text, decVal))) Then
-            ValueSet(ValueSetToolStripComboBox.Text)
+        If ((valText <> "") And (Decimal.TryParse(valText, decVal))) Then
+            ValueSet(valText)
         End If
     End Sub
 
@@ -403,6 +404,8 @@ Partial Public Class TableForm
                 Next
                 DataGridViewUserControl1.Item(index_table_x, index_table_y).Style.BackColor = counttocolor(monitor_count(index_table_x, index_table_y), nowColor_saturation)
                 DataGridViewUserControl1.ResumeLayout()
+                ' Mono's grid does not repaint on a style change.
+                DataGridViewUserControl1.Invalidate()
 
                 'ステータスを表示
                 Dim rectw As Rectangle = DataGridViewUserControl1.GetCellDisplayRectangle(index_table_x, index_table_y, False)
@@ -478,6 +481,7 @@ Partial Public Class TableForm
                     Next
                     DataGridViewUserControl1.Item(index_table_x, index_table_y).Style.BackColor = igtocolorWithArea(index_table_x, index_table_y, nowColor_saturation, dataType)
                     DataGridViewUserControl1.ResumeLayout()
+                    DataGridViewUserControl1.Invalidate()
                     ' Remembers the cell just highlighted so the next tick can skip repainting if
                     ' it has not moved.
                     r_old = index_table_x
@@ -502,6 +506,7 @@ Partial Public Class TableForm
             For index_y = 0 To 20
                 DataGridViewUserControl1.Rows(index_y).HeaderCell.Style.BackColor = HeaderColor(dataType)
             Next
+            DataGridViewUserControl1.Invalidate()
             cell_color_flag = True
         End If
     End Sub

@@ -61,8 +61,8 @@ Partial Public Class TimingForm
                 Exit Sub
             End If
 
-            ' The paste begins at the leftmost selected column of row 0. It stays -1 when no cell
-            ' of row 0 is selected.
+            ' The paste begins at the leftmost selected column of row 0; with no cell of row 0
+            ' selected there is nowhere to paste.
             startcolum = -1
             For col = 0 To Appsetting.SPDCOLUM(dataType) - 1
                 If Table.Item(col, 0).selected Then
@@ -70,6 +70,10 @@ Partial Public Class TimingForm
                     Exit For
                 End If
             Next
+            If startcolum = -1 Then
+                MessageBox.Show(My.Resources.paste_notselect, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
 
             startrow = 0
             colIndex = 0
@@ -409,12 +413,12 @@ Partial Public Class TimingForm
         End If
     End Sub
 
-    Private Sub ValuSetToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SetValueToolStripMenuItem.Click, ChangeValueToolStripMenuItem.Click, ValueSetToolStripComboBox.SelectedIndexChanged
+    Private Sub ValuSetToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ValueSetToolStripComboBox.SelectedIndexChanged
         Dim number As Decimal
-        ' Applies whatever is currently in the combo box text, not the caption of the menu item
-        ' that was clicked.
-        If ValueSetToolStripComboBox.Text <> "" And Decimal.TryParse(ValueSetToolStripComboBox.Text, number) Then
-            ValueSet(ValueSetToolStripComboBox.Text)
+        ' A history entry applies its own caption; the combo box applies the value picked in it.
+        Dim valtext As String = If(TypeOf sender Is ToolStripMenuItem, CType(sender, ToolStripMenuItem).Text, ValueSetToolStripComboBox.Text)
+        If valtext <> "" And Decimal.TryParse(valtext, number) Then
+            ValueSet(valtext)
         End If
     End Sub
 

@@ -15,7 +15,10 @@ Partial Public Class TimingForm
             Return _saveFlag
         End Get
         Set(ByVal value As Boolean)
+            If value = _saveFlag Then Return
             _saveFlag = value
+            ' The title's " *" follows the flag once Load has put up the window's labels.
+            If childToolStripStatuslabel IsNot Nothing Then Call formTitleSet()
         End Set
     End Property
 
@@ -288,7 +291,7 @@ Partial Public Class TimingForm
     Public Sub formTitleSet()
         Dim name As String = filename
         If filename = "" Then name = Appsetting.MAP_NAME(dataType) & My.Resources.newmapname
-        Me.Text = name
+        Me.Text = name & If(saveFlag, "", " *")
         childToolStripStatuslabel.Text = name
         MapnameToolStripStatusLabel.Text = name
         SaveDateToolStripStatusLabel.Text = savedate
@@ -314,12 +317,13 @@ Partial Public Class TimingForm
     End Sub
 
     Private Sub CamOpenNumericUpDown_ValueChanged(sender As Object, e As EventArgs) Handles CamOpenNumericUpDown.ValueChanged
-        openCamAngle = CamOpenNumericUpDown.Value
+        ' The box shows one decimal; a typed value may hold more.
+        openCamAngle = Math.Round(CamOpenNumericUpDown.Value, CamOpenNumericUpDown.DecimalPlaces, MidpointRounding.AwayFromZero)
         saveFlag = False
     End Sub
 
     Private Sub CamCloseNumericUpDown_ValueChanged(sender As Object, e As EventArgs) Handles CamCloseNumericUpDown.ValueChanged
-        closeCamAngle = CamCloseNumericUpDown.Value
+        closeCamAngle = Math.Round(CamCloseNumericUpDown.Value, CamCloseNumericUpDown.DecimalPlaces, MidpointRounding.AwayFromZero)
         saveFlag = False
     End Sub
 

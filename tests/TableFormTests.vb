@@ -177,20 +177,32 @@ Public Class TableFormTests
         Dim f As TableForm = OpenMap(0)
         Try
             SelectCells(f, 0, 0, 1, 1)
-            f.ValueSetToolStripComboBox.Text = "7.5"
-            f.ValuesetToolStripButton.PerformClick()
-            Assert.Equal({7.5D, 7.5D}, {Cell(f, 0, 0), Cell(f, 1, 1)})
-            Assert.Equal("7.5", f.SetValueToolStripMenuItem.DropDownItems(0).Text)
-            Assert.Equal("7.5", f.ChangeValueToolStripMenuItem.DropDownItems(0).Text)
+            For Each value As String In {"7.5", "5"}
+                f.ValueSetToolStripComboBox.Text = value
+                f.ValuesetToolStripButton.PerformClick()
+            Next
+            Assert.Equal({5D, 5D}, {Cell(f, 0, 0), Cell(f, 1, 1)})
+            Assert.Equal("7.5", f.SetValueToolStripMenuItem.DropDownItems(1).Text)
+            Assert.Equal("7.5", f.ChangeValueToolStripMenuItem.DropDownItems(1).Text)
+
+            ' A history entry sets the value it shows; opening its parent item sets nothing.
+            SelectCells(f, 2, 2, 2, 3)
+            f.SetValueToolStripMenuItem.PerformClick()
+            f.ChangeValueToolStripMenuItem.PerformClick()
+            Assert.Equal({2.2D, 2.3D}, {Cell(f, 2, 2), Cell(f, 2, 3)})
+            SelectCells(f, 2, 2, 2, 2)
+            f.SetValueToolStripMenuItem.DropDownItems(1).PerformClick()
+            SelectCells(f, 2, 3, 2, 3)
+            f.ChangeValueToolStripMenuItem.DropDownItems(1).PerformClick()
+            Assert.Equal({7.5D, 7.5D}, {Cell(f, 2, 2), Cell(f, 2, 3)})
 
             f.ValueSetToolStripComboBox.Text = "60"
-            Assert.Contains(Answering(Sub() f.SetValueToolStripMenuItem.PerformClick()), Function(s) s.Contains("above the maximum"))
+            Assert.Contains(Answering(Sub() f.ValuesetToolStripButton.PerformClick()), Function(s) s.Contains("above the maximum"))
             f.ValueSetToolStripComboBox.Text = "-60"
-            Assert.Contains(Answering(Sub() f.ChangeValueToolStripMenuItem.PerformClick()), Function(s) s.Contains("below the minimum"))
-            Assert.Equal(7.5D, Cell(f, 1, 1))
-            SelectCells(f, 2, 2, 2, 2)
+            Assert.Contains(Answering(Sub() f.ValuesetToolStripButton.PerformClick()), Function(s) s.Contains("below the minimum"))
+            Assert.Equal(7.5D, Cell(f, 2, 3))
             f.ValueSetToolStripComboBox.SelectedIndex = 0
-            Assert.Equal(7.5D, Cell(f, 2, 2))
+            Assert.Equal(5D, Cell(f, 2, 3))
         Finally
             f.Close()
         End Try
@@ -228,11 +240,11 @@ Public Class TableFormTests
             Assert.Equal(25D, Cell(f, 2, 1))
             SetCell(f, 5, 2, "10") : SetCell(f, 5, 6, "20")
             SelectCells(f, 5, 2, 5, 6)
-            Click(f.ContextMenuStrip1.Items, "Completion", "Along rpm")
+            Click(f.ContextMenuStrip1.Items, "Completion", "Each rpm column (top to bottom)")
             Assert.Equal(15D, Cell(f, 5, 4))
             SetCell(f, 6, 8, "0") : SetCell(f, 10, 8, "-8")
             SelectCells(f, 6, 8, 10, 8)
-            Click(f.ContextMenuStrip1.Items, "Completion", "Along throttle")
+            Click(f.ContextMenuStrip1.Items, "Completion", "Each throttle row (left to right)")
             Assert.Equal(-2D, Cell(f, 7, 8))
             SetCell(f, 12, 0, "2.5") : SetCell(f, 13, 0, "3.6")
             SelectCells(f, 12, 0, 13, 0)
@@ -268,13 +280,25 @@ Public Class TableFormTests
             App().nowrpm = 2000
             App().nowtps = 500
             App().commOK = True
-            Dim sw As Stopwatch = Stopwatch.StartNew()
-            While sw.ElapsedMilliseconds < 600
-                Application.DoEvents()
-            End While
+            ' Each colouring pass repaints the grid, as Mono does not on a style change.
+            Dim invalidated As Integer = 0
+            AddHandler f.DataGridViewUserControl1.Invalidated, Sub() invalidated += 1
+            Dim wait As Action = Sub()
+                                     Dim sw As Stopwatch = Stopwatch.StartNew()
+                                     While sw.ElapsedMilliseconds < 600
+                                         Application.DoEvents()
+                                     End While
+                                 End Sub
+            wait()
             Assert.Equal(RunHeaderColor(0), f.DataGridViewUserControl1.Columns(2).HeaderCell.Style.BackColor)
             Assert.Equal(RunHeaderColor(0), f.DataGridViewUserControl1.Rows(10).HeaderCell.Style.BackColor)
             Assert.Equal(igtocolor(Cell(f, 2, 10), nowColor_saturation, 0), f.DataGridViewUserControl1.Item(2, 10).Style.BackColor)
+            Assert.True(invalidated > 0)
+            invalidated = 0
+            App().commOK = False
+            wait()
+            Assert.Equal(HeaderColor(0), f.DataGridViewUserControl1.Columns(2).HeaderCell.Style.BackColor)
+            Assert.True(invalidated > 0)
         Finally
             App().commOK = False
             App().nowrpm = 0

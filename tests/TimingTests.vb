@@ -136,4 +136,61 @@ Public Class TimingTests
             frm.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub SetValueHistoryEntrySetsTheValueItShows()
+        Dim frm As TimingForm = OpenTiming(Enumerable.Repeat(10D, SPDCOLUM(5)).ToArray(), 0D, 0D)
+        Dim g As DataGridView = frm.DataGridViewUserControl1
+        Try
+            SelectRow0(g, 5, 5)
+            For Each value As String In {"7.5", "5"}
+                frm.ValueSetToolStripComboBox.Text = value
+                frm.ValuesetToolStripButton.PerformClick()
+            Next
+            SelectRow0(g, 6, 7)
+            frm.SetValueToolStripMenuItem.PerformClick()
+            frm.ChangeValueToolStripMenuItem.PerformClick()
+            Assert.Equal({10D, 10D}, Row0(frm).Skip(6).Take(2))
+            SelectRow0(g, 6, 6)
+            frm.SetValueToolStripMenuItem.DropDownItems(1).PerformClick()
+            SelectRow0(g, 7, 7)
+            frm.ChangeValueToolStripMenuItem.DropDownItems(1).PerformClick()
+            Assert.Equal({5D, 7.5D, 7.5D}, Row0(frm).Skip(5).Take(3))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PasteWithOnlyATimeCellSelectedChangesNothing()
+        Dim frm As TimingForm = OpenTiming(Enumerable.Repeat(10D, SPDCOLUM(5)).ToArray(), 0D, 0D)
+        Dim g As DataGridView = frm.DataGridViewUserControl1
+        Try
+            Clipboard.SetText("1.5")
+            g.ClearSelection()
+            g.Item(3, 1).Selected = True
+            Dim seen As List(Of String) = Answering(Sub() frm.PasteToolStripButton.PerformClick())
+            Assert.Contains(SemiFull_DATA_Editer_MONKEY125_JB02_PRO.My.Resources.Resources.paste_notselect, Assert.Single(seen))
+            Assert.Equal(Enumerable.Repeat(10D, SPDCOLUM(5)), Row0(frm))
+            ' The times still follow a typed value.
+            g.Item(4, 0).Value = 100D
+            Assert.Equal(100D * 1000D / (2000D * 6D), CDec(g.Item(4, 1).Value))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CamAngleIsTakenAsShownAndAnEditMarksTheTitle()
+        Dim frm As TimingForm = OpenTiming(Enumerable.Repeat(10D, SPDCOLUM(5)).ToArray(), 0D, 0D)
+        Try
+            Assert.False(frm.Text.EndsWith("*"))
+            frm.CamCloseNumericUpDown.Value = -20.55D
+            frm.CamOpenNumericUpDown.Value = 20.45D
+            Assert.Equal({-20.6D, 20.5D}, {frm.closeCamAngle, frm.openCamAngle})
+            Assert.Equal("t.ijt *", frm.Text)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
 End Class
