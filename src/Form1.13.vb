@@ -55,6 +55,7 @@ Partial Public Class Form1
                 Array.Copy(fileValues(d, "map", SPDCOLUM(dtype)), maindata, SPDCOLUM(dtype))
                 Dim camopen As Decimal = fileValues(d, "camopen", 1)(0)
                 Dim camclose As Decimal = fileValues(d, "camclose", 1)(0)
+                If Math.Abs(camopen) > 180 OrElse Math.Abs(camclose) > 180 Then Throw New FormatException("camopen/camclose: -180..180")
                 open = Sub() timingForm_Create(maindata, camopen, camclose, dtype, code, name, fullpath, writedate, savedate, version, model, comment)
             ElseIf dtype = 4 OrElse dtype = 7 OrElse dtype = 8 Then
                 Dim subdata2(SUBFORM2_COLUM(dtype)) As Decimal

@@ -323,9 +323,18 @@ Partial Public Class Form1
                     Case DialogResult.Retry
                         Dim selector_form As New Form4
                         ' After Retry the loop goes round again and resends the same wDATA over
-                        ' the new connection.
+                        ' the new connection; Connect's mode read uses wDATA, dLen and commBusy
+                        ' too, so the command in flight is kept and the link held again.
+                        Dim inFlight As String = wDATA
+                        Dim inFlightLen As Integer = dLen
                         Connect()
-                        If ConnectToolStripMenuItem.Checked = False Then Return False
+                        If ConnectToolStripMenuItem.Checked = False Then
+                            commBusy = False
+                            Return False
+                        End If
+                        wDATA = inFlight
+                        dLen = inFlightLen
+                        commBusy = True
                     Case Else
                         commBusy = False
                         Return False

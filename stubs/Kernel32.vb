@@ -23,8 +23,9 @@ Public Module Kernel32
     Private nextHandle As Integer = 100
 
     Public Function CreateFile(ByVal lpFileName As String, ByVal dwDesiredAccess As Integer, ByVal dwShareMode As Integer, ByVal lpSecurityAttributes As IntPtr, ByVal dwCreationDisposition As Integer, ByVal dwFlagsAndAttributes As Integer, ByVal hTemplateFile As IntPtr) As Integer
-        If String.IsNullOrWhiteSpace(lpFileName) Then Return INVALID_HANDLE_VALUE
-        Dim unit As ControllerStandIn = ControllerStandIn.ForPort(lpFileName.Replace("\\.\", ""))
+        Dim portName As String = If(lpFileName, "").Replace("\\.\", "")
+        If String.IsNullOrWhiteSpace(portName) Then Return INVALID_HANDLE_VALUE
+        Dim unit As ControllerStandIn = ControllerStandIn.ForPort(portName)
         If unit.Unplugged Then Return INVALID_HANDLE_VALUE
         nextHandle += 1
         openPorts(nextHandle) = New PortHandle With {.Unit = unit}

@@ -144,6 +144,13 @@ Public Class FilesTests
             Assert.Null(Opened(Sub() seen = Answering(Sub() Assert.False(f.loadMAP(cut, False, "CREATE", 0)))))
             Assert.Single(seen)
         Next
+        ' A cam angle outside -180..180 is malformed too.
+        Dim cam As String = System.IO.Path.Combine(Dir, "cam" & MAP_EXT(5))
+        System.IO.File.WriteAllLines(cam, {"type=" & DATATYPE_CONST(5), "version=", "model=", "writedate=", "savedate=", "comment=",
+                                           "map=" & String.Join(" ", Enumerable.Repeat("0", SPDCOLUM(5))), "camopen=500", "camclose=0"})
+        Dim camSeen As List(Of String) = Nothing
+        Assert.Null(Opened(Sub() camSeen = Answering(Sub() Assert.False(f.loadMAP(cam, False, "CREATE", 0)))))
+        Assert.Contains("could not be read", Assert.Single(camSeen))
         For Each name As String In {"map.txt", "missing.ign"}
             Dim seen As List(Of String) = Nothing
             Assert.Null(Opened(Sub() seen = Answering(Sub() Assert.False(f.loadMAP(System.IO.Path.Combine(Dir, name), False, "CREATE", 0)))))

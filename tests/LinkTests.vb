@@ -115,6 +115,37 @@ Public Class LinkTests
                                                                    End Function)
         Assert.False(f.ConnectToolStripMenuItem.Checked)
         Assert.Contains(seen, Function(s) s.Contains("LINK6"))
+        ' A blank port name does not open, as on Windows.
+        seen = Answering(Sub() f.Connect(), Function(w)
+                                                If TypeOf w Is Form4 Then DirectCast(w, Form4).portName = ""
+                                                Return DialogResult.OK
+                                            End Function)
+        Assert.False(f.ConnectToolStripMenuItem.Checked)
+        Assert.Contains(seen, Function(s) s.Contains("could not be opened"))
+    End Sub
+
+    <Fact>
+    Public Sub RetryAfterNoAnswerSendsTheCommandInFlightAgain()
+        Dim f As Form1 = App()
+        Dim unit As ControllerStandIn = ConnectTo("LINK9")
+        unit.Memory(&H2800 + 5) = 42
+        unit.Silent = True
+        ' Retry in the "No answer" box, then OK in Form4 with the controller answering again.
+        Dim seen As List(Of String) = Answering(Sub() Assert.True(f.readdata("t", &H2800)),
+                                                Function(w)
+                                                    If TypeOf w Is Form4 Then DirectCast(w, Form4).portName = "LINK9" : Return DialogResult.OK
+                                                    unit.Silent = False
+                                                    Return DialogResult.Retry
+                                                End Function)
+        Assert.Equal(2, seen.Count)
+        Assert.Equal(42, f.readTemp(5))
+        Assert.True(f.ConnectToolStripMenuItem.Checked)
+        ' Retry, then Cancel in Form4: the read fails and leaves the link free.
+        unit.Silent = True
+        seen = Answering(Sub() Assert.False(f.readdata("t", &H2800)), Function(w) If(TypeOf w Is Form4, DialogResult.Cancel, DialogResult.Retry))
+        unit.Silent = False
+        Assert.False(f.commBusy)
+        Assert.False(f.ConnectToolStripMenuItem.Checked)
     End Sub
 
     <Fact>
