@@ -124,6 +124,8 @@ Partial Public Class TableForm
             name = MAP_NAME(dataType) & My.Resources.newmapname
         End If
         Me.Text = MAP_NAME(dataType).Trim() & " - " & name & If(saveFlag, "", " *")
+        ' Mono's MDI frame repaints its caption for a new Text only when sent WM_NCPAINT (&H85).
+        If IsHandleCreated Then WndProc(Message.Create(Handle, &H85, New IntPtr(1), IntPtr.Zero))
         MapnameToolStripStatusLabel.Text = name
         SaveDateToolStripStatusLabel.Text = savedate
         WriteDateToolStripStatusLabel.Text = writedate

@@ -292,6 +292,8 @@ Partial Public Class TimingForm
         Dim name As String = filename
         If filename = "" Then name = Appsetting.MAP_NAME(dataType) & My.Resources.newmapname
         Me.Text = name & If(saveFlag, "", " *")
+        ' Mono's MDI frame repaints its caption for a new Text only when sent WM_NCPAINT (&H85).
+        If IsHandleCreated Then WndProc(Message.Create(Handle, &H85, New IntPtr(1), IntPtr.Zero))
         childToolStripStatuslabel.Text = name
         MapnameToolStripStatusLabel.Text = name
         SaveDateToolStripStatusLabel.Text = savedate

@@ -230,6 +230,26 @@ Public Class TableFormTests
         End Try
     End Sub
 
+    ' Mono's grid begins an edit on a press of the current cell, and that edit's old text would be
+    ' committed over what the cell menu sets.
+    <Fact>
+    Public Sub RightPressOnTheCurrentCellBeginsNoEdit()
+        Dim f As TableForm = OpenMap(0)
+        Try
+            Dim g As DataGridView = f.DataGridViewUserControl1
+            g.CurrentCell = g.Item(1, 1)
+            Dim r As Rectangle = g.GetCellDisplayRectangle(1, 1, False)
+            GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(g,
+                New Object() {New MouseEventArgs(MouseButtons.Right, 1, r.X + 5, r.Y + 5, 0)})
+            Assert.False(g.IsCurrentCellInEditMode)
+            Click(f.ContextMenuStrip1.Items, "Increase", "+5")
+            g.CurrentCell = g.Item(2, 2)
+            Assert.Equal(6.1D, Cell(f, 1, 1))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CompletionsAndRound()
         Dim f As TableForm = OpenMap(0)
