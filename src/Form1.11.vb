@@ -52,6 +52,7 @@ Partial Public Class Form1
                 If mapselectform.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                     data2Select = CInt(mapselectform.result)
                 Else
+                    mapselectform.Dispose()
                     Return False
                 End If
                 mapselectform.Dispose()
@@ -246,6 +247,7 @@ Partial Public Class Form1
             If mapselectform.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 data2Select = CInt(mapselectform.result)
             Else
+                mapselectform.Dispose()
                 Return False
             End If
             mapselectform.Dispose()
@@ -382,6 +384,7 @@ Partial Public Class Form1
                 If mapselectform.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                     data2Select = CInt(mapselectform.result)
                 Else
+                    mapselectform.Dispose()
                     Return False
                 End If
                 mapselectform.Dispose()

@@ -32,6 +32,7 @@ Partial Public Class Form1
                     '記録場所取得
                     childFrm.writedmap = MapSelectFrm.result
                 Else
+                    MapSelectFrm.Dispose()
                     Return False
                 End If
                 MapSelectFrm.Dispose()
@@ -57,14 +58,15 @@ Partial Public Class Form1
                     setparam = childFrm.DataGridViewUserControl1.Item(dataX, 0).Value * MAP_POINTADJUST(childFrm.dataType)
                 ElseIf j = 1 Then 'Camopen 0.1
                     If dataX = 0 Then 'cam_open
-                        ' Cam angles are stored in tenths of a degree. A negative value is turned
-                        ' into its 16-bit two's complement here, before the type clamp below.
+                        ' Cam angles are stored in tenths of a degree. For an unsigned table a
+                        ' negative value is turned into its 16-bit two's complement here, before
+                        ' the type clamp below; a signed table's clamp does that itself.
                         ' Example: -12.5 gives -125, then 65536 - 125 = 65411 (&HFF83).
                         setparam = childFrm.openCamAngle * 10
                         If setparam < -32768 Then
                             setparam = -32768
                         End If
-                        If setparam < 0 Then
+                        If setparam < 0 And MAP_SIGNFLAG(childFrm.dataType) = False Then
                             setparam = &H10000 + setparam
                         End If
                     ElseIf dataX = 1 Then 'cam_close
@@ -72,7 +74,7 @@ Partial Public Class Form1
                         If setparam < -32768 Then
                             setparam = -32768
                         End If
-                        If setparam < 0 Then
+                        If setparam < 0 And MAP_SIGNFLAG(childFrm.dataType) = False Then
                             setparam = &H10000 + setparam
                         End If
                     Else
@@ -191,7 +193,7 @@ Partial Public Class Form1
                         If setparam < -32768 Then
                             setparam = -32768
                         End If
-                        If setparam < 0 Then
+                        If setparam < 0 And MAP_SIGNFLAG(datatype) = False Then
                             setparam = &H10000 + setparam
                         End If
                     ElseIf dataX = 1 Then 'cam_close
@@ -199,7 +201,7 @@ Partial Public Class Form1
                         If setparam < -32768 Then
                             setparam = -32768
                         End If
-                        If setparam < 0 Then
+                        If setparam < 0 And MAP_SIGNFLAG(datatype) = False Then
                             setparam = &H10000 + setparam
                         End If
                     Else
@@ -281,6 +283,7 @@ Partial Public Class Form1
                     '記録場所取得
                     childFrm.writedmap = MapSelectFrm.result
                 Else
+                    MapSelectFrm.Dispose()
                     Return False
                 End If
                 MapSelectFrm.Dispose()

@@ -53,6 +53,7 @@ Partial Public Class Form1
                     If tempMapSelectForm.ShowDialog = Windows.Forms.DialogResult.OK Then
                         childFrm.writedmap = CInt(tempMapSelectForm.result)
                     Else
+                        tempMapSelectForm.Dispose()
                         Return False
                     End If
                     tempMapSelectForm.Dispose()

@@ -36,6 +36,7 @@ Partial Public Class Form1
                     'Set the pump map to be wrote to ECU
                     childFrm.writedmap = mCheck.result
                 Else
+                    mCheck.Dispose()
                     Return False
                 End If
                 mCheck.Dispose()

@@ -60,6 +60,7 @@ Partial Public Class Form1
                     If mapselectfrm.ShowDialog = Windows.Forms.DialogResult.OK Then
                         childFrm.writedmap = mapselectfrm.result
                     Else
+                        mapselectfrm.Dispose()
                         Return False
                     End If
                     mapselectfrm.Dispose()

@@ -39,6 +39,7 @@ Partial Public Class Form1
                     If mfrm.ShowDialog = DialogResult.OK Then
                         childFrm.writedmap = CInt(mfrm.result)
                     Else
+                        mfrm.Dispose()
                         Return False
                     End If
                     mfrm.Dispose()

@@ -60,6 +60,7 @@ Partial Public Class Form1
                 'I GUESS HERE WE NEED TO WAIT
                 For TimeoutCounter = 0 To COMM_TIMEOUT
                     If commBusy = False Then Exit For
+                    Threading.Thread.Sleep(1)
                 Next
                 If (commBusy = True) Then
                     MessageBox.Show(My.Resources.comm_err_timeout, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -106,11 +107,13 @@ Partial Public Class Form1
 
                 sum = 0
                 ' The checksum is the byte sum of positions 0 to 69, truncated to 16 bits, e.g. a
-                ' sum of &H1A2B3 must match "A2B3". The error message shows the untruncated sum.
+                ' sum of &H1A2B3 must match "A2B3". The error message shows the untruncated sum;
+                ' checksum characters that are not hex fail the check the same way.
                 For i = 0 To 69
                     sum += rDATA(i)
                 Next
-                If (sum And &HFFFF) <> Convert.ToInt32(Chr(rDATA(70)) & Chr(rDATA(71)) & Chr(rDATA(72)) & Chr(rDATA(73)), 16) Then
+                Dim replySum As Integer
+                If Not Integer.TryParse(Chr(rDATA(70)) & Chr(rDATA(71)) & Chr(rDATA(72)) & Chr(rDATA(73)), Globalization.NumberStyles.AllowHexSpecifier, Nothing, replySum) OrElse (sum And &HFFFF) <> replySum Then
                     MessageBox.Show(My.Resources.comm_failure_checksum & "CHECKSUM:" & sum & Chr(10) & Chr(10) & "DATA:" & System.Text.Encoding.GetEncoding(932).GetString(rDATA) & Chr(10) & Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     retBool = False
                     Exit For
@@ -131,6 +134,7 @@ Partial Public Class Form1
                     End If
                     If (retBool = False) Then Exit For
                 Next
+                If (retBool = False) Then Exit Do
 
                 ' Each reply carries 32 bytes, so 32 replies fill one bank.
                 loadcounter += 32

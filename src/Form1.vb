@@ -46,7 +46,6 @@ Partial Public Class Form1
         bRet = PurgeComm(hComm, 15)
         commOK = False
         Timer1.Enabled = False
-        bRet = CloseHandle(hComm)
         ConnectToolStripMenuItem.Checked = False
         ConnectToolStripMenuItem.Enabled = True
         DisconnectToolStripMenuItem.Enabled = False
@@ -54,8 +53,9 @@ Partial Public Class Form1
         ConnectToolStripStatusLabel.Text = My.Resources.status_connect_Disconnect
         ConnectToolStripStatusLabel.ForeColor = Color.Black
         ConnectToolStripStatusLabel.BackColor = Color.LightGray
+        ' The port is queried while still open, then closed once.
         bRet = ClearCommError(hComm, errno, stCOMSTAT)
-        CloseHandle(hComm)
+        bRet = CloseHandle(hComm)
         ' Zero marks that no port handle is held.
         hComm = 0
     End Sub
@@ -112,6 +112,7 @@ Partial Public Class Form1
                     childFrm.writedmap = MapSelectBox.result
                 Else
                     ' Cancelling the bank choice returns before anything is staged or sent.
+                    MapSelectBox.Dispose()
                     Return False
                 End If
                 MapSelectBox.Dispose()
@@ -422,6 +423,7 @@ Partial Public Class Form1
             If (MapSelectBox.ShowDialog() = DialogResult.OK) Then
                 childFrm.writedmap = MapSelectBox.result
             Else
+                MapSelectBox.Dispose()
                 Return False
             End If
             MapSelectBox.Dispose()

@@ -11,11 +11,12 @@ Public Class ControllerStandIn
     Public EEPROMMode As Integer
     Public ReadOnly Status(17) As Integer
     Public ReadOnly Status2(17) As Integer
-    ' Set by a test: a port that will not open, a socket held by another program ("E1"), or a
-    ' controller that does not answer at all.
+    ' Set by a test: a port that will not open, a socket held by another program ("E1"), a
+    ' controller that does not answer at all, or read replies whose checksum arrives garbled.
     Public Unplugged As Boolean
     Public SocketInUse As Boolean
     Public Silent As Boolean
+    Public NoisyChecksum As Boolean
     Public ReadOnly Commands As New List(Of String)
 
     Public Shared Function ForPort(ByVal portName As String) As ControllerStandIn
@@ -41,7 +42,7 @@ Public Class ControllerStandIn
                 For i As Integer = 0 To 31
                     reply &= Memory((address + i) And &HFFFF).ToString("X2")
                 Next
-                reply &= Sum(reply, 70).ToString("X4")
+                reply &= If(NoisyChecksum, "G?Z!", Sum(reply, 70).ToString("X4"))
             Case "b"c
                 Dim parts() As String = args.Split(":"c)
                 Dim offset As Integer = Convert.ToInt32(parts(0), 16)

@@ -22,6 +22,13 @@ Public Class LinkTests
         Assert.True(f.readdata("t", &H2800))
         Assert.Equal(CByte(1000 Mod 251), f.readTemp(1000))
         Assert.Equal(CByte(1000 Mod 251), unit.Memory(&H2800 + 1000))
+        ' A checksum that is not hex fails the read as a checksum error, and frees the link.
+        unit.NoisyChecksum = True
+        Dim seen As List(Of String) = Answering(Sub() Assert.False(f.readdata("t", &H2800)))
+        unit.NoisyChecksum = False
+        Assert.Contains(SemiFull_DATA_Editer_MONKEY125_JB02_PRO.My.Resources.Resources.comm_failure_checksum, Assert.Single(seen))
+        Assert.False(f.commUse)
+        Assert.False(Application.UseWaitCursor)
         f.DisconnectToolStripMenuItem.PerformClick()
         Assert.False(f.ConnectToolStripMenuItem.Checked)
         Assert.Equal(0, f.hComm)
