@@ -241,7 +241,7 @@ Partial Public Class TableForm
 
         '　/　VER追加
         Dim filenameStr As String = ""
-        ' filenameStr2 always holds the shortened display name used in every caption and tooltip.
+        ' filenameStr2 holds the shortened display name used in every caption.
         Dim filenameStr2 As String = ""
 
 
@@ -273,8 +273,8 @@ Partial Public Class TableForm
         '　メニュー書込(Ever)
         '　ボタン書込
         WriteToolStripMenuItem.Text = filenameStr2 & " - " & Appsetting.ENIGMAMENU_TITLE(Me.dataType) & " " & My.Resources.title_data_write & Ver
-        ' The tooltip shows the same shortened name, not the full file name.
-        WriteToolStripMenuItem.ToolTipText = filenameStr2
+        ' The tooltip shows the full file name that the caption shortens.
+        WriteToolStripMenuItem.ToolTipText = filenameStr
 
         ' The menu item and the toolbar button are built from the same expression, so a caption
         ' change must be made in both lines.
@@ -283,7 +283,7 @@ Partial Public Class TableForm
         '　メニュー検証
         '　ボタン検証
         VerifyToolStripMenuItem.Text = filenameStr2 & " - " & Appsetting.ENIGMAMENU_TITLE(Me.dataType) & " " & My.Resources.title_data_verify & Ver
-        VerifyToolStripMenuItem.ToolTipText = filenameStr2
+        VerifyToolStripMenuItem.ToolTipText = filenameStr
 
         VerifyToolStripButton.Text = filenameStr2 & " - " & Appsetting.ENIGMAMENU_TITLE(Me.dataType) & " " & My.Resources.title_data_verify & Ver
     End Sub

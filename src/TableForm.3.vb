@@ -187,6 +187,7 @@ Partial Public Class TableForm
                 Me.Subform3ToolStripMenuItem.Visible = True
                 Me.Subform3ToolStripButton.Visible = True
                 Me.Subform3ToolStripMenuItem.Text = appsetting.SUBFORM3_TITLE(dataType)
+                Me.Subform3ToolStripButton.Text = appsetting.SUBFORM3_TITLE(dataType)
                 Subform3ToolStripMenuItem_Click(Me, e)
             Else
                 Me.Subform3ToolStripMenuItem.Visible = False

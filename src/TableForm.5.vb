@@ -48,8 +48,8 @@ Partial Public Class TableForm
 
     ''' <summary>
     ''' Bilinear fill of the selection's bounding box from its four corner cells, which are read
-    ''' from the grid even when not selected and are never changed. Needs at least one selected
-    ''' cell, since Item(0) on an empty selection throws.
+    ''' from the grid even when not selected and are never changed. With no cell selected it
+    ''' does nothing.
     ''' </summary>
     Private Sub ComplementCornerToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim index_y2 As Integer
@@ -63,6 +63,7 @@ Partial Public Class TableForm
 
         Dim val_min As Decimal = VALUE_MIN(dataType)
         Dim val_max As Decimal = VALUE_MAX(dataType)
+        If DataGridViewUserControl1.SelectedCells.Count = 0 Then Exit Sub
 
         saveFlag = False '値がかわったので保存済みじゃない
         ' Taken before any cell changes so undo restores the values from before this fill.
@@ -151,6 +152,7 @@ Partial Public Class TableForm
 
         Dim val_min As Decimal = VALUE_MIN(dataType)
         Dim val_max As Decimal = VALUE_MAX(dataType)
+        If DataGridViewUserControl1.SelectedCells.Count = 0 Then Exit Sub
 
         saveFlag = False '値がかわったので保存済みじゃない
         saveUndoBuffer()
@@ -224,6 +226,7 @@ Partial Public Class TableForm
 
         Dim val_min As Decimal = VALUE_MIN(dataType)
         Dim val_max As Decimal = VALUE_MAX(dataType)
+        If DataGridViewUserControl1.SelectedCells.Count = 0 Then Exit Sub
 
         saveFlag = False '値がかわったので保存済みじゃない
         saveUndoBuffer()
@@ -445,9 +448,9 @@ Partial Public Class TableForm
                 label2.Location = New System.Drawing.Point(x, location_y)
                 label2.Size = New System.Drawing.Size(1, DataGridViewUserControl1.Height - location_y)
 
-                ' The vertical line turns white while rpm is within 100 of index_table_x * 500,
-                ' black otherwise.
-                If Form1.nowrpm < index_table_x * 500 + 100 And Form1.nowrpm < index_table_x * 500 + 100 And Form1.nowrpm > index_table_x * 500 - 100 Then
+                ' The vertical line turns white while rpm is within 100 of the column's own rpm,
+                ' the same window the readings are accumulated in, black otherwise.
+                If Form1.nowrpm < index_table_x * SPDRESOLUTION(dataType) + 100 And Form1.nowrpm < index_table_x * SPDRESOLUTION(dataType) + 100 And Form1.nowrpm > index_table_x * SPDRESOLUTION(dataType) - 100 Then
                     label2.BackColor = Color.White
                 Else
                     label2.BackColor = Color.Black

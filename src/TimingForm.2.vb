@@ -52,8 +52,6 @@ Partial Public Class TimingForm
         cellvalue = 0
 
         Table = DataGridViewUserControl1
-        'データ変更前の値を保持しておく
-        Call saveUndoBuffer()
         '選択されているセルがある時
         If Table.SelectedCells.Count >= 1 Or Table.CurrentCell Is Nothing Then
             If Table.SelectedCells.Count = 0 Then
@@ -79,8 +77,7 @@ Partial Public Class TimingForm
             colIndex = 0
             errCount = 0
             ' First pass only checks that every non-empty field in every line parses. An invalid
-            ' field stops the paste before any cell is written, although the undo snapshot has
-            ' already been taken.
+            ' field stops the paste before any cell is written or the undo snapshot is taken.
             For Each row In rows
                 cbstring = row.Split(CType(vbTab, Char()))
                 colIndex = 0
@@ -120,6 +117,8 @@ Partial Public Class TimingForm
                     Exit Sub
                 End If
             End If
+            'データ変更前の値を保持しておく
+            Call saveUndoBuffer()
             ' Held True while cells are written in bulk, and cleared only after calcAngleTime.
             refreshDisable = True
             For Each row In rows
@@ -168,7 +167,8 @@ Partial Public Class TimingForm
             For Each row In rows
                 cbstring = row.Split(CType(vbTab, Char()))
                 ' With nothing selected but a current cell set, each pasted line must have exactly
-                ' one field per grid column, and its first field must parse.
+                ' one field per grid column, and its first field must parse. The line goes into
+                ' row 0, whichever row is current, since the ms row follows from it.
                 If cbstring.Length <> Table.ColumnCount Then
                     MessageBox.Show(My.Resources.paste_notcolum, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
@@ -179,17 +179,21 @@ Partial Public Class TimingForm
                     Exit Sub
                 End If
 
+                Call saveUndoBuffer()
                 refreshDisable = True
-                If Decimal.TryParse(cbstring(start_c), Globalization.NumberStyles.Float Or Globalization.NumberStyles.AllowThousands, Nothing, cellvalue) Then
-                    If cellvalue < ModelSetting.VALUE_MIN(dataType) Then
-                        cellvalue = ModelSetting.VALUE_MIN(dataType)
+                For start_c = 0 To dgvRow.Cells.Count - 1
+                    If Decimal.TryParse(cbstring(start_c), Globalization.NumberStyles.Float Or Globalization.NumberStyles.AllowThousands, Nothing, cellvalue) Then
+                        If cellvalue < ModelSetting.VALUE_MIN(dataType) Then
+                            cellvalue = ModelSetting.VALUE_MIN(dataType)
+                        End If
+                        If cellvalue > ModelSetting.VALUE_MAX(dataType) Then
+                            cellvalue = ModelSetting.VALUE_MAX(dataType)
+                        End If
+                    Else
+                        cellvalue = 0
                     End If
-                    If cellvalue > ModelSetting.VALUE_MAX(dataType) Then
-                        cellvalue = ModelSetting.VALUE_MAX(dataType)
-                    End If
-                Else
-                    cellvalue = 0
-                End If
+                    Table.Item(start_c, 0).Value = cellvalue
+                Next
 
                 refreshDisable = False
                 Exit For
@@ -435,6 +439,8 @@ Partial Public Class TimingForm
         Dim i As Object
         min = ModelSetting.VALUE_MIN(dataType)
         max = ModelSetting.VALUE_MAX(dataType)
+        ' With no cell selected there are no ends to fill between.
+        If GridView.SelectedCells.Count = 0 Then Exit Sub
 
         saveFlag = False
         '編集前のデータを保存

@@ -270,6 +270,10 @@ Public Class TableFormTests
             SelectCells(f, 12, 0, 13, 0)
             Click(f.ContextMenuStrip1.Items, "Round")
             Assert.Equal({2D, 4D}, {Cell(f, 12, 0), Cell(f, 13, 0)})
+            ' With nothing selected a completion changes nothing.
+            f.DataGridViewUserControl1.ClearSelection()
+            Click(f.ContextMenuStrip1.Items, "Completion", "Corners")
+            Assert.Equal(25D, Cell(f, 2, 1))
         Finally
             f.Close()
         End Try

@@ -105,6 +105,17 @@ Public Class TimingTests
             Next
             Assert.Equal(Enumerable.Repeat(10D, SPDCOLUM(5)), Row0(frm))
             Assert.False(frm.UndoToolStripButton.Enabled)
+
+            ' A current cell with nothing selected takes a whole line into row 0; completion
+            ' with nothing selected then changes nothing.
+            Dim line As IEnumerable(Of Decimal) = Enumerable.Range(1, SPDCOLUM(5)).Select(Function(i) CDec(i))
+            Clipboard.SetText(String.Join(vbTab, line))
+            g.CurrentCell = g.Item(3, 1)
+            g.ClearSelection()
+            frm.PasteToolStripButton.PerformClick()
+            Assert.Equal(line, Row0(frm))
+            frm.ContextMenuStrip1.Items.OfType(Of ToolStripMenuItem)().Last().PerformClick()
+            Assert.Equal(line, Row0(frm))
         Finally
             frm.Close()
         End Try
