@@ -450,7 +450,7 @@ Partial Public Class TableForm
 
                 ' The vertical line turns white while rpm is within 100 of the column's own rpm,
                 ' the same window the readings are accumulated in, black otherwise.
-                If Form1.nowrpm < index_table_x * SPDRESOLUTION(dataType) + 100 And Form1.nowrpm < index_table_x * SPDRESOLUTION(dataType) + 100 And Form1.nowrpm > index_table_x * SPDRESOLUTION(dataType) - 100 Then
+                If Form1.nowrpm < index_table_x * SPDRESOLUTION(dataType) + 100 And Form1.nowrpm > index_table_x * SPDRESOLUTION(dataType) - 100 Then
                     label2.BackColor = Color.White
                 Else
                     label2.BackColor = Color.Black
