@@ -192,8 +192,8 @@ Partial Public Class TableForm
     ''' </summary>
     Private frmMDIchart As ChartForm = Nothing
     Private frmMDIdwell As dwellForm = Nothing
-    Private frmMDIsubform2 As Form16 = Nothing
-    Private frmMDIsubform3 As Form26 = Nothing
+    Private frmMDIsubform2 As SubTable2Form = Nothing
+    Private frmMDIsubform3 As SubTable3Form = Nothing
 
     ''' <summary>
     ''' Created once with the form, so page and printer settings made on it last as long as this

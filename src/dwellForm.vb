@@ -2,7 +2,7 @@
 ''' A sub table window of a map window: one row of values over x = XMIN + i * RESOLUTION. It
 ''' edits the map window's array in place (so save, write and verify see the edit), keeps each
 ''' value within Y_MIN to Y_MAX in steps of 1 / complement, marks the map unsaved and closes with
-''' the map window. dwellForm, Form16 and Form26 give it their own table.
+''' the map window. dwellForm, SubTable2Form and SubTable3Form give it their own table.
 ''' </summary>
 Public Class SubTableForm
     Inherits System.Windows.Forms.Form

@@ -26,8 +26,8 @@ Public Class FilesTests
             Dim ext As String = If(d < 0, PUMP_EXT, MAP_EXT(d))
             Dim w As Form = Opened(Sub() Answering(Sub() f.NewNToolStripMenuItem.PerformClick(),
                 Function(m)
-                    If TypeOf m Is Form18 Then DirectCast(m, Form18).TypeListBox.SelectedItem = label
-                    If TypeOf m Is Form25 Then DirectCast(m, Form25).NameTextBox.Text = "new"
+                    If TypeOf m Is NewMapTypeForm Then DirectCast(m, NewMapTypeForm).TypeListBox.SelectedItem = label
+                    If TypeOf m Is NewFileNameForm Then DirectCast(m, NewFileNameForm).NameTextBox.Text = "new"
                     Return DialogResult.OK
                 End Function))
             Dim o As Object = w

@@ -63,7 +63,7 @@ Public Class LinkTests
         Assert.Equal(9000, f.revlimit)
         Assert.Equal(-10, f.nowtemp)
         Assert.Equal(900, f.nowECUIgniter)
-        Dim panel As Form3 = f.MdiChildren.OfType(Of Form3)().Single()
+        Dim panel As StatusPanelForm = f.MdiChildren.OfType(Of StatusPanelForm)().Single()
         f.FahrenheitToolStripMenuItem.PerformClick()
         panel.ShowValues()
         Assert.Contains("14 °F", panel.ValuesLabel.Text)
@@ -117,14 +117,14 @@ Public Class LinkTests
         Assert.False(f.ConnectToolStripMenuItem.Checked)
         ControllerStandIn.ForPort("LINK6").Unplugged = True
         Dim seen As List(Of String) = Answering(Sub() f.Connect(), Function(w)
-                                                                       If TypeOf w Is Form4 Then DirectCast(w, Form4).portName = "LINK6"
+                                                                       If TypeOf w Is ConnectForm Then DirectCast(w, ConnectForm).portName = "LINK6"
                                                                        Return DialogResult.OK
                                                                    End Function)
         Assert.False(f.ConnectToolStripMenuItem.Checked)
         Assert.Contains(seen, Function(s) s.Contains("LINK6"))
         ' A blank port name does not open, as on Windows.
         seen = Answering(Sub() f.Connect(), Function(w)
-                                                If TypeOf w Is Form4 Then DirectCast(w, Form4).portName = ""
+                                                If TypeOf w Is ConnectForm Then DirectCast(w, ConnectForm).portName = ""
                                                 Return DialogResult.OK
                                             End Function)
         Assert.False(f.ConnectToolStripMenuItem.Checked)
@@ -137,19 +137,19 @@ Public Class LinkTests
         Dim unit As ControllerStandIn = ConnectTo("LINK9")
         unit.Memory(&H2800 + 5) = 42
         unit.Silent = True
-        ' Retry in the "No answer" box, then OK in Form4 with the controller answering again.
+        ' Retry in the "No answer" box, then OK in ConnectForm with the controller answering again.
         Dim seen As List(Of String) = Answering(Sub() Assert.True(f.readdata("t", &H2800)),
                                                 Function(w)
-                                                    If TypeOf w Is Form4 Then DirectCast(w, Form4).portName = "LINK9" : Return DialogResult.OK
+                                                    If TypeOf w Is ConnectForm Then DirectCast(w, ConnectForm).portName = "LINK9" : Return DialogResult.OK
                                                     unit.Silent = False
                                                     Return DialogResult.Retry
                                                 End Function)
         Assert.Equal(2, seen.Count)
         Assert.Equal(42, f.readTemp(5))
         Assert.True(f.ConnectToolStripMenuItem.Checked)
-        ' Retry, then Cancel in Form4: the read fails and leaves the link free.
+        ' Retry, then Cancel in ConnectForm: the read fails and leaves the link free.
         unit.Silent = True
-        seen = Answering(Sub() Assert.False(f.readdata("t", &H2800)), Function(w) If(TypeOf w Is Form4, DialogResult.Cancel, DialogResult.Retry))
+        seen = Answering(Sub() Assert.False(f.readdata("t", &H2800)), Function(w) If(TypeOf w Is ConnectForm, DialogResult.Cancel, DialogResult.Retry))
         unit.Silent = False
         Assert.False(f.commBusy)
         Assert.False(f.ConnectToolStripMenuItem.Checked)
@@ -175,7 +175,7 @@ Public Class LinkTests
     <Fact>
     Public Sub LayoutResetPutsThePanelBack()
         Dim f As Form1 = App()
-        Dim panel As Form3 = f.MdiChildren.OfType(Of Form3)().Single()
+        Dim panel As StatusPanelForm = f.MdiChildren.OfType(Of StatusPanelForm)().Single()
         panel.Location = New Point(3, 400)
         f.LayoutResetToolStripMenuItem.PerformClick()
         Assert.Equal(New Point(f.panelform_x, f.panelform_y), panel.Location)

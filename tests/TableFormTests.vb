@@ -87,7 +87,7 @@ Public Class TableFormTests
             Assert.Same(f, App().ActiveMdiChild)
             Dim asked As Boolean = False
             Answering(Sub() f.NewToolStripButton.PerformClick(), Function(w)
-                                                                      asked = asked Or TypeOf w Is Form18
+                                                                      asked = asked Or TypeOf w Is NewMapTypeForm
                                                                       Return DialogResult.Cancel
                                                                   End Function)
             Assert.True(asked)

@@ -38,8 +38,8 @@ Public Class TableViewsTests
                 Dim chart As ChartForm = Children(Of ChartForm)().Single()
                 Assert.Equal(New Point(f.chartForm_x, f.chartForm_y), chart.Location)
                 Assert.Equal(If(dtype = 2, 1, 0), Children(Of dwellForm)().Count)
-                Assert.Equal(1, Children(Of Form16)().Count)
-                Assert.Equal(If(dtype = 1, 1, 0), Children(Of Form26)().Count)
+                Assert.Equal(1, Children(Of SubTable2Form)().Count)
+                Assert.Equal(If(dtype = 1, 1, 0), Children(Of SubTable3Form)().Count)
                 chart.Close()
                 f.GraphToolStripMenuItem.PerformClick()
                 f.GraphToolStripMenuItem.PerformClick()
@@ -56,7 +56,7 @@ Public Class TableViewsTests
             End Try
             Application.DoEvents()
             Assert.Empty(Children(Of ChartForm)())
-            Assert.Empty(Children(Of Form16)())
+            Assert.Empty(Children(Of SubTable2Form)())
         Next
     End Sub
 

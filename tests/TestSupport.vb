@@ -48,13 +48,13 @@ Public Module TestSupport
         Return CStr(field.GetValue(f))
     End Function
 
-    ''' <summary>Connects App() to a fresh port of the controller stand-in through Form4.</summary>
+    ''' <summary>Connects App() to a fresh port of the controller stand-in through ConnectForm.</summary>
     Public Function ConnectTo(ByVal port As String) As ControllerStandIn
         Dim f As Form1 = App()
         If f.ConnectToolStripMenuItem.Checked Then f.Disconnect()
         Answering(Sub() f.Connect(),
                   Function(w)
-                      If TypeOf w Is Form4 Then DirectCast(w, Form4).portName = port : DirectCast(w, Form4).socket = 1
+                      If TypeOf w Is ConnectForm Then DirectCast(w, ConnectForm).portName = port : DirectCast(w, ConnectForm).socket = 1
                       Return DialogResult.OK
                   End Function)
         Return ControllerStandIn.ForPort(port)

@@ -32,7 +32,7 @@ Public Class ToolsTests
             Next
         Next
         Dim shown As New List(Of String)
-        Open(Of Dialog6)(f.MapConfirmToolStripMenuItem,
+        Open(Of MapConfirmForm)(f.MapConfirmToolStripMenuItem,
             Sub(d)
                 For Each row As DataGridViewRow In d.MapGridView.Rows
                     shown.Add(String.Join("|", row.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value))))
@@ -51,7 +51,7 @@ Public Class ToolsTests
         unit.Mode = &H10
         unit.EEPROMMode = &H10
         Dim shownMode As String = ""
-        Open(Of Form17)(f.IgnitionModeSettingToolStripMenuItem,
+        Open(Of IgnitionModeForm)(f.IgnitionModeSettingToolStripMenuItem,
             Sub(m)
                 shownMode = m.ModeLabel.Text
                 m.ModeComboBox.SelectedIndex = 1
@@ -73,7 +73,7 @@ Public Class ToolsTests
         unit.Status2(0) = &H1234
         unit.Status2(16) = &HABCD
         Dim cells As New List(Of Object)
-        Open(Of Form10)(f.TestToolStripMenuItem,
+        Open(Of Status2Form)(f.TestToolStripMenuItem,
             Sub(t)
                 cells.Add(t.StatusGridView.Rows(0).Cells(1).Value)
                 cells.Add(t.StatusGridView.Rows(16).Cells(1).Value)
@@ -95,9 +95,9 @@ Public Class ToolsTests
         Dim hadReplacer As Boolean = Settings().hasReplacer
         Settings().hasReplacer = True
         Dim texts As New List(Of String)
-        Open(Of Form6)(f.TPSSettingToolStripMenuItem, Sub(w) texts.AddRange({w.ValueLabels(0).Text, w.ValueLabels(1).Text}))
-        Open(Of Form8)(f.RevLimitToolStripMenuItem, Sub(w) texts.AddRange({w.ValueLabels(0).Text, w.ValueLabels(1).Text}))
-        Open(Of Form22)(f.ReplacerSettingToolStripMenuItem, Sub(w) texts.AddRange({w.ValueLabels(0).Text, w.ValueLabels(1).Text, w.ValueLabels(2).Text}))
+        Open(Of TpsSettingForm)(f.TPSSettingToolStripMenuItem, Sub(w) texts.AddRange({w.ValueLabels(0).Text, w.ValueLabels(1).Text}))
+        Open(Of RevLimitForm)(f.RevLimitToolStripMenuItem, Sub(w) texts.AddRange({w.ValueLabels(0).Text, w.ValueLabels(1).Text}))
+        Open(Of ReplacerSettingForm)(f.ReplacerSettingToolStripMenuItem, Sub(w) texts.AddRange({w.ValueLabels(0).Text, w.ValueLabels(1).Text, w.ValueLabels(2).Text}))
         Settings().hasReplacer = hadReplacer
         f.Disconnect()
         Assert.Equal({"Throttle position: 50.5 %", "Adapted throttle: 100.0 %", "Engine speed: 8000 rpm", "Rev limit: 12000 rpm",
@@ -110,7 +110,7 @@ Public Class ToolsTests
         ConnectTo("TOOLS5")
         Dim hadReplacer As Boolean = Settings().hasReplacer
         Settings().hasReplacer = False
-        Dim seen As List(Of String) = Open(Of Form22)(f.ReplacerSettingToolStripMenuItem, Sub(w) Return)
+        Dim seen As List(Of String) = Open(Of ReplacerSettingForm)(f.ReplacerSettingToolStripMenuItem, Sub(w) Return)
         Settings().hasReplacer = hadReplacer
         f.Disconnect()
         Assert.Single(seen)

@@ -2,7 +2,7 @@
 ''' The type chooser of New: one line per map type, labelled with its MAP_NAME / PUMP_NAME.
 ''' OK sets result to the type code Form1's New handler selects on; Cancel leaves it Nothing.
 ''' </summary>
-Public Class Form18
+Public Class NewMapTypeForm
     Inherits System.Windows.Forms.Form
     Public result As String
 
@@ -44,7 +44,7 @@ Public Class Form18
         DialogResult = DialogResult.OK
     End Sub
 
-    Private Sub Form18_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub NewMapTypeForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         If DialogResult = DialogResult.OK AndAlso TypeListBox.SelectedIndex >= 0 Then
             result = codes(TypeListBox.SelectedIndex)
         Else

@@ -3,7 +3,7 @@
 ''' ignition map written with writeMode. Bit 0 of the mode selects the ignition map (set) or the
 ''' ignition adjust map (clear); Form1.appMode follows it as Connect sets it.
 ''' </summary>
-Public Class Form17
+Public Class IgnitionModeForm
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents ModeLabel As New Label
@@ -34,7 +34,7 @@ Public Class Form17
         Controls.AddRange(New Control() {ModeLabel, EEPROMModeLabel, ModeComboBox, Write_Button, OK_Button})
     End Sub
 
-    Private Sub Form17_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub IgnitionModeForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         If Form1.readmode() Then ShowMode()
     End Sub
 

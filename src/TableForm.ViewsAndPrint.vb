@@ -62,10 +62,10 @@ Partial Public Class TableForm
         showHelper(frmMDIdwell, Function() New dwellForm(Me), dwellForm_x, dwellForm_y, dwellForm_w, dwellForm_h)
     End Sub
     Private Sub Subform2ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Subform2ToolStripMenuItem.Click, Subform2ToolStripButton.Click
-        showHelper(frmMDIsubform2, Function() New Form16(Me), subForm2_x, subForm2_y, subForm2_w, subForm2_h)
+        showHelper(frmMDIsubform2, Function() New SubTable2Form(Me), subForm2_x, subForm2_y, subForm2_w, subForm2_h)
     End Sub
     Private Sub Subform3ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Subform3ToolStripMenuItem.Click, Subform3ToolStripButton.Click
-        showHelper(frmMDIsubform3, Function() New Form26(Me), subForm3_x, subForm3_y, subForm3_w, subForm3_h)
+        showHelper(frmMDIsubform3, Function() New SubTable3Form(Me), subForm3_x, subForm3_y, subForm3_w, subForm3_h)
     End Sub
 
     ' Zoom: zoom_size steps of 10% from the font size 10 the grid starts with.

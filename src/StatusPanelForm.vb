@@ -2,7 +2,7 @@
 ''' The status panel: the live values Form1's Timer1 decodes from the controller's status
 ''' while connected, temperatures in the unit My.Settings.unitTemperature picks.
 ''' </summary>
-Public Class Form3
+Public Class StatusPanelForm
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents Timer1 As New Timer With {.Interval = 200}

@@ -10,7 +10,7 @@ Partial Public Class Form1
         Dim retstring As String
 
         'タイプ選択ダイアログの生成
-        Dim f As Form18 = New Form18
+        Dim f As NewMapTypeForm = New NewMapTypeForm
         ' If the dialog is not confirmed, retstring stays Nothing and no case matches, so nothing
         ' is created; any unlisted string is ignored the same way.
         retstring = Nothing
@@ -52,7 +52,7 @@ Partial Public Class Form1
 
         '空データの作成
         'Createは空にした場合の引数
-        Dim f As Form25 = New Form25
+        Dim f As NewFileNameForm = New NewFileNameForm
         ' dtype selects the extension the name dialog uses from MAP_EXT.
         f.extension = MAP_EXT(dtype)
         f.ShowDialog()
@@ -67,7 +67,7 @@ Partial Public Class Form1
     Public Sub createPump()
         '空データの作成
         'Createは空にした場合の引数
-        Dim f As Form25 = New Form25
+        Dim f As NewFileNameForm = New NewFileNameForm
         f.extension = PUMP_EXT
         f.ShowDialog()
         f.Dispose()
@@ -81,7 +81,7 @@ Partial Public Class Form1
     Public Sub createInjectionTiming(ByVal dtype)
         '空データの作成
         'Createは空にした場合の引数
-        Dim f As Form25 = New Form25
+        Dim f As NewFileNameForm = New NewFileNameForm
         f.extension = MAP_EXT(dtype)
         f.ShowDialog()
         f.Dispose()
@@ -95,7 +95,7 @@ Partial Public Class Form1
     Public Sub createTemp(ByVal dtype)
         '空データの作成
         'Createは空にした場合の引数
-        Dim f As Form25 = New Form25
+        Dim f As NewFileNameForm = New NewFileNameForm
         f.extension = MAP_EXT(dtype)
         f.ShowDialog()
         f.Dispose()

@@ -2,7 +2,7 @@
 ''' Asks for the file name of a new map. extension (set before showing) is added to the name
 ''' typed unless it already ends with it; filename is "" when cancelled or left empty.
 ''' </summary>
-Public Class Form25
+Public Class NewFileNameForm
     Inherits System.Windows.Forms.Form
     Public extension As String
     Public filename As String = ""
@@ -33,11 +33,11 @@ Public Class Form25
         Controls.AddRange(New Control() {nameLabel, NameTextBox, ExtensionLabel, OK_Button, Cancel_Button})
     End Sub
 
-    Private Sub Form25_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+    Private Sub NewFileNameForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         ExtensionLabel.Text = extension
     End Sub
 
-    Private Sub Form25_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub NewFileNameForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         Dim name As String = NameTextBox.Text.Trim()
         If DialogResult <> DialogResult.OK OrElse name = "" Then
             filename = ""

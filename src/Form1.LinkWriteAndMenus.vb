@@ -7,7 +7,7 @@ Partial Public Class Form1
     Friend WithEvents CelsiusToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FahrenheitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
-    Private panelform As Form3
+    Private panelform As StatusPanelForm
     Public panelform_x As Integer
     Public panelform_y As Integer
     Public panelform_w As Integer
@@ -321,7 +321,7 @@ Partial Public Class Form1
                 Disconnect()
                 Select Case MessageBox.Show(My.Resources.comm_err, My.Resources.messagebox_error, MessageBoxButtons.RetryCancel)
                     Case DialogResult.Retry
-                        Dim selector_form As New Form4
+                        Dim selector_form As New ConnectForm
                         ' After Retry the loop goes round again and resends the same wDATA over
                         ' the new connection; Connect's mode read uses wDATA, dLen and commBusy
                         ' too, so the command in flight is kept and the link held again.
@@ -455,7 +455,7 @@ Partial Public Class Form1
             If ConnectToolStripMenuItem.Checked = False Then Return
         End If
 
-        Dim selector_form As New Form10
+        Dim selector_form As New Status2Form
 
         ' Forms shown with ShowDialog are not disposed when closed, so Dispose is called
         ' explicitly.
@@ -472,7 +472,7 @@ Partial Public Class Form1
         ' The replacer settings form opens only when My.Settings.hasReplacer is set. Otherwise an
         ' error is shown.
         If My.Settings.hasReplacer = True Then
-            Dim selector_form As New Form22
+            Dim selector_form As New ReplacerSettingForm
 
             selector_form.ShowDialog()
             selector_form.Dispose()
@@ -492,7 +492,7 @@ Partial Public Class Form1
         IgnitionModeSetting()
     End Sub
     Private Sub IgnitionModeSetting()
-        Dim selector_form As New Form17
+        Dim selector_form As New IgnitionModeForm
 
         selector_form.ShowDialog()
         selector_form.Dispose()

@@ -2,7 +2,7 @@
 ''' Sub table 3 (subdata3, SUBFORM3_*), for example the voltage correction. It has no complement
 ''' setting, so its step is 1 / SUBFORM3_POINTADJUST, the resolution it is stored with.
 ''' </summary>
-Public Class Form26
+Public Class SubTable3Form
     Inherits SubTableForm
 
     Public Sub New(ByVal table As TableForm)

@@ -305,7 +305,7 @@ Partial Public Class Form1
             Next
         Next
 
-        Dim mfrm As New Dialog6
+        Dim mfrm As New MapConfirmForm
         mfrm.ShowDialog()
         mfrm.Dispose()
         Exit Sub
@@ -317,7 +317,7 @@ Partial Public Class Form1
             If ConnectToolStripMenuItem.Checked = False Then Exit Sub
         End If
 
-        Dim mfrm As New Form6
+        Dim mfrm As New TpsSettingForm
         mfrm.ShowDialog()
         mfrm.Dispose()
         Exit Sub
@@ -329,7 +329,7 @@ Partial Public Class Form1
             If ConnectToolStripMenuItem.Checked = False Then Exit Sub
         End If
 
-        Dim mfrm As New Form8
+        Dim mfrm As New RevLimitForm
         mfrm.ShowDialog()
         mfrm.Dispose()
         Exit Sub

@@ -30,4 +30,14 @@ Partial Public Class Form1
         ReadIgnitionToolStripMenuItem.Visible = appMode
         ReadIgnitionAdjToolStripMenuItem.Visible = Not appMode
     End Sub
+
+    ' Controller menu: reads the injection timing map (type 5) into a new timing editor.
+    Private Sub ReadTimingToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReadTimingToolStripMenuItem.Click
+        readTimingData(5)
+    End Sub
+
+    ' Reads the accelerator pump map from the controller into a new pump editor.
+    Private Sub ReadPumpToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ReadPumpToolStripMenuItem.Click
+        readPumpdata()
+    End Sub
 End Class

@@ -2,7 +2,7 @@
 ''' Test: the controller's second status record (readstatus2), its 18 fields as sent (hex; the
 ''' 70-byte reply holds only the first digit of field 17), read again while the window is open.
 ''' </summary>
-Public Class Form10
+Public Class Status2Form
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents StatusGridView As New DataGridView
@@ -45,7 +45,7 @@ Public Class Form10
         Timer1.Start()
     End Sub
 
-    Private Sub Form10_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub Status2Form_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
         Timer1.Stop()
     End Sub
 End Class

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Rev limit: the live engine speed and the rev limit that Form1's Timer1 decodes.
 ''' </summary>
-Public Class Form8
+Public Class RevLimitForm
     Inherits LiveValuesForm
 
     Public Sub New()

@@ -2,7 +2,7 @@
 ''' Replacer setting: the stock ECU's signals as the replacer sees them, which Form1's Timer1
 ''' decodes (injector on time, dwell, igniter in tenths of a degree).
 ''' </summary>
-Public Class Form22
+Public Class ReplacerSettingForm
     Inherits LiveValuesForm
 
     Public Sub New()

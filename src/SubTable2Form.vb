@@ -1,5 +1,5 @@
 ''' <summary>Sub table 2 (subdata2, SUBFORM2_*), for example the temperature correction.</summary>
-Public Class Form16
+Public Class SubTable2Form
     Inherits SubTableForm
 
     Public Sub New(ByVal table As TableForm)

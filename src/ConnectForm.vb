@@ -2,7 +2,7 @@
 ''' The link selector: the serial port (the machine's ports and the last one used) and the
 ''' controller's socket number.
 ''' </summary>
-Public Class Form4
+Public Class ConnectForm
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents PortComboBox As New ComboBox

@@ -2,7 +2,7 @@
 ''' TPS setting: the live throttle position and the adapted throttle position that Form1's
 ''' Timer1 decodes (0-1000), shown in percent.
 ''' </summary>
-Public Class Form6
+Public Class TpsSettingForm
     Inherits LiveValuesForm
 
     Public Sub New()

@@ -2,7 +2,7 @@
 ''' Map confirm: the header texts Form1.MapConfirmToolStripMenuItem_Click read from every stored
 ''' bank, one row per data type and slot. Index 0 holds the accel pump pair.
 ''' </summary>
-Public Class Dialog6
+Public Class MapConfirmForm
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents MapGridView As New DataGridView

@@ -22,7 +22,7 @@ Partial Public Class Form1
         adjform_init()
         mruList = New CMRmedia.MRUMenu(RecentFilesToolStripMenuItem)
         restoreRecentFiles()
-        panelform = New Form3()
+        panelform = New StatusPanelForm()
         panelform.MdiParent = Me
         panelform.Location = New Point(panelform_x, panelform_y)
         panelform.Size = New Size(panelform_w, panelform_h)
@@ -89,11 +89,11 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Asks for the port and socket number (Form4), opens the port into hComm and shows the link
+    ''' Asks for the port and socket number (ConnectForm), opens the port into hComm and shows the link
     ''' as connected. Returns False when cancelled or when the port does not open.
     ''' </summary>
     Public Function Connect_noModeCheck() As Boolean
-        Dim selector As New Form4
+        Dim selector As New ConnectForm
         selector.portName = My.Settings.portName
         selector.socket = My.Settings.socketNo
         Dim answer As DialogResult = selector.ShowDialog()
