@@ -78,13 +78,12 @@ Partial Public Class Form1
                 ' The length of 16 is written as two hex digits, "10".
                 wDATA = wDATA + Strings.Right("0" + Hex(buffsize), 2) + ":"     'Length 2Byte
 
-                Dim checksum As Integer = ad + buffsize
+                Dim checksum As Integer
                 For j As Integer = 0 To (buffsize - 1)
                     ' readTemp holds the banks back to back, 1024 bytes each, in the order of the
                     ' banks array. banksWhileCnt counts banks sent so far, not the bank number i.
                     ' readTemp must therefore hold at least 1024 * banks.Count() bytes.
                     readvalue = readTemp(ad + j + 1024 * banksWhileCnt)
-                    checksum = checksum + readvalue
                     wDATA = wDATA + Strings.Right("0" + Hex(readvalue), 2)
                 Next
                 checksum = 0
@@ -321,7 +320,6 @@ Partial Public Class Form1
                 Disconnect()
                 Select Case MessageBox.Show(My.Resources.comm_err, My.Resources.messagebox_error, MessageBoxButtons.RetryCancel)
                     Case DialogResult.Retry
-                        Dim selector_form As New ConnectForm
                         ' After Retry the loop goes round again and resends the same wDATA over
                         ' the new connection; Connect's mode read uses wDATA, dLen and commBusy
                         ' too, so the command in flight is kept and the link held again.
