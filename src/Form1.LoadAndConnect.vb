@@ -34,15 +34,15 @@ Partial Public Class Form1
     ''' the main menu, which Mono's MDI does not do by itself; the editor's own strip is hidden.
     ''' </summary>
     Private Sub Form1_MdiChildActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MdiChildActivate
-        If mergedMenu IsNot Nothing Then ToolStripManager.RevertMerge(MenuStrip1, mergedMenu)
-        mergedMenu = Nothing
+        If mergedChildMenuStrip IsNot Nothing Then ToolStripManager.RevertMerge(MenuStrip1, mergedChildMenuStrip)
+        mergedChildMenuStrip = Nothing
         If ActiveMdiChild IsNot Nothing AndAlso ActiveMdiChild.MainMenuStrip IsNot Nothing Then
-            mergedMenu = ActiveMdiChild.MainMenuStrip
-            ToolStripManager.Merge(mergedMenu, MenuStrip1)
-            mergedMenu.Visible = False
+            mergedChildMenuStrip = ActiveMdiChild.MainMenuStrip
+            ToolStripManager.Merge(mergedChildMenuStrip, MenuStrip1)
+            mergedChildMenuStrip.Visible = False
         End If
     End Sub
-    Private mergedMenu As MenuStrip
+    Private mergedChildMenuStrip As MenuStrip
 
     ''' <summary>
     ''' Sets the default window places: the map editor at the top left, its chart to its right,
