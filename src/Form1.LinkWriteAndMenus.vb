@@ -42,7 +42,7 @@ Partial Public Class Form1
         Me.AddOwnedForm(ProgDialog)
         ProgDialog.Show()
 
-        For Each i As Integer In banks
+        For Each bank As Integer In banks
             For ad As Integer = 0 To 1023 Step 16
                 timeout = 0
                 ' Waits about 100 Sleep(1) rounds, at least 100 ms, for any command in flight to
@@ -81,7 +81,7 @@ Partial Public Class Form1
                 Dim checksum As Integer
                 For j As Integer = 0 To (buffsize - 1)
                     ' readTemp holds the banks back to back, 1024 bytes each, in the order of the
-                    ' banks array. banksWhileCnt counts banks sent so far, not the bank number i.
+                    ' banks array. banksWhileCnt counts banks sent so far, not the bank address bank.
                     ' readTemp must therefore hold at least 1024 * banks.Count() bytes.
                     readvalue = readTemp(ad + j + 1024 * banksWhileCnt)
                     wDATA = wDATA + Strings.Right("0" + Hex(readvalue), 2)
@@ -152,7 +152,7 @@ Partial Public Class Form1
                 End If
 
                 ' bank address
-                wDATA = "w" + socketNo.ToString("D2") + ":" + Strings.Right("000" + Hex(i), 4) 'channel,2byte-bank
+                wDATA = "w" + socketNo.ToString("D2") + ":" + Strings.Right("000" + Hex(bank), 4) 'channel,2byte-bank
                 dLen = Len(wDATA)
 
                 If write_read_comm(6) = False Then
@@ -175,7 +175,7 @@ Partial Public Class Form1
                 ' failure, and flag stays True.
                 If (rDATA(0) = Asc("W") And (Chr(rDATA(1)) + Chr(rDATA(2)) + Chr(rDATA(3)) + Chr(rDATA(4)) = Strings.Right("000" + Hex(&H2400), 4))) Then
                     MessageBox.Show(String.Format(My.Resources.information_powerdown, "Semi-Full"), My.Resources.messagebox_infomation, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                ElseIf rDATA(0) <> Asc("W") Or (Chr(rDATA(1)) + Chr(rDATA(2)) + Chr(rDATA(3)) + Chr(rDATA(4)) <> Strings.Right("000" + Hex(i), 4)) Then 'bank_type
+                ElseIf rDATA(0) <> Asc("W") Or (Chr(rDATA(1)) + Chr(rDATA(2)) + Chr(rDATA(3)) + Chr(rDATA(4)) <> Strings.Right("000" + Hex(bank), 4)) Then 'bank_type
                     MessageBox.Show(My.Resources.comm_failure_format + Chr(10) + "DATA:" + Encoding.GetEncoding(932).GetString(rDATA) + Chr(10) + Chr(10), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     flag = False
                     Exit For
