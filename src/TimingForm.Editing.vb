@@ -21,7 +21,6 @@ Partial Public Class TimingForm
         Dim rows() As String
         Dim cbstring() As String
         Dim column() As Boolean
-        Dim columncheck(20) As Boolean
         Dim startrow As Integer
         Dim startcolum As Integer
         Dim col As Object = Nothing
@@ -49,8 +48,6 @@ Partial Public Class TimingForm
         cbstr = cbstr.TrimEnd(CType(vbLf, Char()))
         rows = cbstr.Split(CType(vbLf, Char()))
 
-        cellvalue = 0
-
         Table = DataGridViewUserControl1
         '選択されているセルがある時
         If Table.SelectedCells.Count >= 1 Or Table.CurrentCell Is Nothing Then
@@ -74,13 +71,11 @@ Partial Public Class TimingForm
             End If
 
             startrow = 0
-            colIndex = 0
             errCount = 0
             ' First pass only checks that every non-empty field in every line parses. An invalid
             ' field stops the paste before any cell is written or the undo snapshot is taken.
             For Each row In rows
                 cbstring = row.Split(CType(vbTab, Char()))
-                colIndex = 0
                 For Each colums In cbstring
                     errCount += 1
                     If colums <> "" Then
@@ -92,7 +87,6 @@ Partial Public Class TimingForm
                             Exit Sub
                         End If
                     End If
-                    colIndex += 1
                 Next
                 startrow += 1
             Next
@@ -107,10 +101,7 @@ Partial Public Class TimingForm
                     End If
                 Next
                 If selectedcolum = Appsetting.SPDCOLUM(dataType) Then
-                    columncheck(0) = True
                     columnCount += 1
-                Else
-                    columncheck(0) = False
                 End If
                 If columnCount = 0 Then
                     MessageBox.Show(My.Resources.paste_notline, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
