@@ -21,10 +21,10 @@ Partial Public Class TimingForm
         Dim rows() As String
         Dim cbstring() As String
         Dim column() As Boolean
-        Dim startrow As Integer
+        Dim lineCount As Integer
         Dim startcolum As Integer
         Dim col As Object = Nothing
-        Dim errCount As Integer
+        Dim fieldCount As Integer
         Dim colIndex As Integer
         Dim selectedcolum As Integer
 
@@ -70,14 +70,14 @@ Partial Public Class TimingForm
                 Exit Sub
             End If
 
-            startrow = 0
-            errCount = 0
+            lineCount = 0
+            fieldCount = 0
             ' First pass only checks that every non-empty field in every line parses. An invalid
             ' field stops the paste before any cell is written or the undo snapshot is taken.
             For Each row In rows
                 cbstring = row.Split(CType(vbTab, Char()))
                 For Each colums In cbstring
-                    errCount += 1
+                    fieldCount += 1
                     If colums <> "" Then
                         ' NumberStyles.Float with AllowThousands and a Nothing provider parses
                         ' with the current culture, so "1,234.5" reads as 1234.5 where the comma
@@ -88,12 +88,12 @@ Partial Public Class TimingForm
                         End If
                     End If
                 Next
-                startrow += 1
+                lineCount += 1
             Next
 
             ' A single line with exactly one field per column counts as a full-row paste. It is
             ' accepted only when every column of row 0 is selected.
-            If errCount = Appsetting.SPDCOLUM(dataType) And startrow = 1 Then
+            If fieldCount = Appsetting.SPDCOLUM(dataType) And lineCount = 1 Then
                 selectedcolum = 0
                 For col = 0 To Appsetting.SPDCOLUM(dataType) - 1
                     If Table.Item(col, 0).selected Then
