@@ -344,12 +344,10 @@ Partial Public Class TimingForm
             ' Values outside the model range are rejected with a message and return False. No undo
             ' snapshot is taken and no cell changes.
             If valnum > max Then
-                valnum = max
                 MessageBox.Show(My.Resources.setting_value_over, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             End If
             If valnum < min Then
-                valnum = min
                 MessageBox.Show(My.Resources.setting_value_under, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             End If
@@ -425,11 +423,7 @@ Partial Public Class TimingForm
     Private Sub ComplementToolStripButton_Click(sender As Object, e As EventArgs)
         Dim GridView As DataGridView = DataGridViewUserControl1
         Dim sr, er As Integer, sc, ec As Integer, r, c As Integer
-        Dim min As Decimal
-        Dim max As Decimal
         Dim i As Object
-        min = ModelSetting.VALUE_MIN(dataType)
-        max = ModelSetting.VALUE_MAX(dataType)
         ' With no cell selected there are no ends to fill between.
         If GridView.SelectedCells.Count = 0 Then Exit Sub
 
