@@ -81,7 +81,7 @@ Partial Public Class Form1
                 Dim checksum As Integer
                 For j As Integer = 0 To (buffsize - 1)
                     ' readTemp holds the banks back to back, 1024 bytes each, in the order of the
-                    ' banks array. banksWhileCnt counts banks sent so far, not the bank address bank.
+                    ' banks array. banksWhileCnt counts banks sent so far, not the bank address.
                     ' readTemp must therefore hold at least 1024 * banks.Count() bytes.
                     readvalue = readTemp(ad + j + 1024 * banksWhileCnt)
                     wDATA = wDATA + Strings.Right("0" + Hex(readvalue), 2)
