@@ -147,7 +147,7 @@ Partial Class TimingForm
         '
         Me.ContextMenuStrip3.BackColor = System.Drawing.SystemColors.Window
         Me.ContextMenuStrip3.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CopyToolStripMenuItem3, Me.PasteToolStripMenuItem3})
-        Me.ContextMenuStrip3.Name = "ContextMenuStrip1"
+        Me.ContextMenuStrip3.Name = "ContextMenuStrip3"
         Me.ContextMenuStrip3.ShowImageMargin = False
         Me.ContextMenuStrip3.ShowItemToolTips = False
         resources.ApplyResources(Me.ContextMenuStrip3, "ContextMenuStrip3")
@@ -166,7 +166,7 @@ Partial Class TimingForm
         '
         Me.ContextMenuStrip2.BackColor = System.Drawing.SystemColors.Window
         Me.ContextMenuStrip2.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CopyToolStripMenuItem2, Me.PasteToolStripMenuItem2, Me.ToolStripSeparator6, Me.InsertColumnToolStripMenuItem, Me.DeleteColumnToolStripMenuItem})
-        Me.ContextMenuStrip2.Name = "ContextMenuStrip1"
+        Me.ContextMenuStrip2.Name = "ContextMenuStrip2"
         Me.ContextMenuStrip2.ShowImageMargin = False
         Me.ContextMenuStrip2.ShowItemToolTips = False
         resources.ApplyResources(Me.ContextMenuStrip2, "ContextMenuStrip2")
