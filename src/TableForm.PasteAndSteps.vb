@@ -6,7 +6,7 @@ Partial Public Class TableForm
     ''' <summary>
     ''' スプレッドシートからデータセルへの貼り付け
     ''' </summary>
-    Private Sub PasteVToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PastePToolStripMenuItem.Click, PasteToolStripMenuItem.Click, PasteToolStripMenuItem2.Click, PasteToolStripMenuItem3.Click, PasteToolStripButton.Click '貼パタ00-01
+    Private Sub PasteVToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PastePToolStripMenuItem.Click, PasteToolStripMenuItem.Click, PasteToolStripMenuItem2.Click, PasteToolStripMenuItem3.Click, PasteToolStripButton.Click
         Dim i, j As Object
         Dim setdata As Decimal 'Decimal型取得実体
         Dim dmy As DataGridView = DataGridViewUserControl1
@@ -322,7 +322,7 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
 
 
     'VALUE MAXを超えない範囲で指定数値*1～5
-    Private Sub sub倍率変更_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) '数秀06-01
+    Private Sub sub倍率変更_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' DirectCast throws if the sender is not a ToolStripMenuItem.
         Dim menu As ToolStripMenuItem = DirectCast(sender, ToolStripMenuItem)
         magnifications(menu)
@@ -349,7 +349,6 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
         ' then 185.1, then 185, then 18.5. Clamping comes after rounding.
         For multi_count = 0 To dmy.SelectedCells.Count - 1
 
-            '動作修正番号Set9B01-01
             If idleArea(dmy.SelectedCells(multi_count).ColumnIndex, dmy.SelectedCells(multi_count).RowIndex, dataType) Then Continue For
 
             'セルへの書き込み
@@ -372,7 +371,7 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
     End Sub
 
     'VALUE MAXを超えない範囲で選択数値増加
-    Private Sub sub増_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) '数秀06-02
+    Private Sub sub増_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim menu As ToolStripMenuItem = DirectCast(sender, ToolStripMenuItem)
         increase(menu)
     End Sub
@@ -394,7 +393,6 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
         ' The menu text minus its first character is added without rounding, then the result
         ' is clamped to the model limits. Cells for which idleArea is True are skipped.
         For multi_count = 0 To dmy.SelectedCells.Count - 1
-            '動作修正番号Set9B01-01
             If idleArea(dmy.SelectedCells(multi_count).ColumnIndex, dmy.SelectedCells(multi_count).RowIndex, dataType) Then Continue For
 
             'セルへの書き込み
@@ -418,7 +416,7 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
     End Sub
 
     'VALUE MINを下回らない範囲で選択数値減少
-    Private Sub sub減_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) '数秀06-03
+    Private Sub sub減_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim menu As ToolStripMenuItem = DirectCast(sender, ToolStripMenuItem)
         decrease(menu)
     End Sub
@@ -440,7 +438,6 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
         ' The menu value is subtracted, then the result is clamped to the model limits. Cells
         ' for which idleArea is True are skipped.
         For multi_count = 0 To dmy.SelectedCells.Count - 1
-            '動作修正番号Set9B01-01
             If idleArea(dmy.SelectedCells(multi_count).ColumnIndex, dmy.SelectedCells(multi_count).RowIndex, dataType) Then Continue For
 
             'セルへの書き込み
@@ -499,7 +496,6 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
 
             'セルへの書き込み
             For multi_count = 0 To dmy.SelectedCells.Count - 1
-                '動作変更番号Set9B01-01
                 If idleArea(dmy.SelectedCells(multi_count).ColumnIndex, dmy.SelectedCells(multi_count).RowIndex, dataType) Then Continue For
                 dmy.SelectedCells(multi_count).Value = num
                 dmy.SelectedCells(multi_count).Style.BackColor = igtocolorWithArea(dmy.SelectedCells(multi_count).ColumnIndex, dmy.SelectedCells(multi_count).RowIndex, Appsetting.tableColor_saturation, dataType)
