@@ -478,12 +478,10 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
             If num <= VALUE_MAXvalue Then '範囲内
                 If num >= VALUE_MINvalue Then
                 Else
-                    num = VALUE_MINvalue
                     MessageBox.Show(My.Resources.setting_value_under, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Return False
                 End If
             Else
-                num = VALUE_MAXvalue
                 MessageBox.Show(My.Resources.setting_value_over, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             End If

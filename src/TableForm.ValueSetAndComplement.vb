@@ -59,10 +59,8 @@ Partial Public Class TableForm
         Dim index As Object
         Dim index_table_x, index_table_y As Integer
         Dim table As DataGridView
-        Dim val, val_minus_0, val_minus_1, val_plus_0, val_plus_1, val_minus, val_plus, val_result As Decimal
+        Dim val_minus_0, val_minus_1, val_plus_0, val_plus_1, val_minus, val_plus, val_result As Decimal
 
-        Dim val_min As Decimal = VALUE_MIN(dataType)
-        Dim val_max As Decimal = VALUE_MAX(dataType)
         If DataGridViewUserControl1.SelectedCells.Count = 0 Then Exit Sub
 
         saveFlag = False '値がかわったので保存済みじゃない
@@ -148,10 +146,8 @@ Partial Public Class TableForm
         Dim index As Object
         Dim index_table_x, index_table_y As Integer
         Dim table As DataGridView
-        Dim val_tps_min, val_rpm_min, val_tps_max, val_rpm_max, val As Decimal
+        Dim val_rpm_min, val_rpm_max, val As Decimal
 
-        Dim val_min As Decimal = VALUE_MIN(dataType)
-        Dim val_max As Decimal = VALUE_MAX(dataType)
         If DataGridViewUserControl1.SelectedCells.Count = 0 Then Exit Sub
 
         saveFlag = False '値がかわったので保存済みじゃない
@@ -178,9 +174,6 @@ Partial Public Class TableForm
                 index_x2 = table.SelectedCells.Item(index).ColumnIndex
             End If
         Next
-
-        val_tps_min = table.Item(index_x, index_y2).Value
-        val_tps_max = table.Item(index_x2, index_y2).Value
 
         For index = 0 To (table.SelectedCells.Count - 1)
             index_table_x = table.SelectedCells.Item(index).ColumnIndex
@@ -222,10 +215,8 @@ Partial Public Class TableForm
         Dim index As Object
         Dim index_table_x, index_table_y As Integer
         Dim table As DataGridView
-        Dim val_tps_min, val_rpm_min, val_tps_max, val_rpm_max, val As Decimal
+        Dim val_rpm_min, val_rpm_max, val As Decimal
 
-        Dim val_min As Decimal = VALUE_MIN(dataType)
-        Dim val_max As Decimal = VALUE_MAX(dataType)
         If DataGridViewUserControl1.SelectedCells.Count = 0 Then Exit Sub
 
         saveFlag = False '値がかわったので保存済みじゃない
@@ -252,9 +243,6 @@ Partial Public Class TableForm
                 index_x2 = table.SelectedCells.Item(index).ColumnIndex
             End If
         Next
-
-        val_tps_min = table.Item(index_x, index_y2).Value
-        val_tps_max = table.Item(index_x2, index_y2).Value
 
         For index = 0 To (table.SelectedCells.Count - 1)
             index_table_x = table.SelectedCells.Item(index).ColumnIndex
@@ -327,9 +315,7 @@ Partial Public Class TableForm
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Dim val As Decimal
         Dim index_table_x, index_table_y As Integer
-        Dim index_table_x_old, index_table_y_old As Integer
         Dim index_x, index_y As Integer
-        Dim index_x_plus, index_y_plus As Integer
 
         If Form1.commOK = True Then
             ' Adding half a step rounds rpm to the nearest column; with a resolution of 500, rpm
@@ -411,7 +397,6 @@ Partial Public Class TableForm
                 DataGridViewUserControl1.Invalidate()
 
                 'ステータスを表示
-                Dim rectw As Rectangle = DataGridViewUserControl1.GetCellDisplayRectangle(index_table_x, index_table_y, False)
                 Dim location_x As Integer = DataGridViewUserControl1.Location.X + DataGridViewUserControl1.RowHeadersWidth
                 Dim location_y As Integer = DataGridViewUserControl1.Location.Y + DataGridViewUserControl1.ColumnHeadersHeight
                 Dim label_width As Integer = DataGridViewUserControl1.Width - location_x
