@@ -195,7 +195,7 @@ Partial Public Class TableForm
             End If
 
             'Icon grobal setting
-            Me.Icon = DirectCast(appsetting.FormIcon(dataType), Icon)
+            Me.Icon = appsetting.FormIcon(dataType)
 
             'tableform title grobal setting
             Call formTitleSet()

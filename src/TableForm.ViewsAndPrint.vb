@@ -51,7 +51,7 @@ Partial Public Class TableForm
         frm.StartPosition = FormStartPosition.Manual
         frm.Location = New Point(x, y)
         frm.Size = New Size(w, h)
-        frm.Icon = DirectCast(FormIcon(dataType), Icon)
+        frm.Icon = FormIcon(dataType)
         frm.Show()
     End Sub
 
