@@ -214,12 +214,12 @@ Partial Public Class TableForm
 
         ' Rounding is offered only for map types 0 and 1, and only in the right-click menu.
         If Me.dataType = 0 Or Me.dataType = 1 Then
-            Dim oMCoilRun_Round As New ToolStripMenuItem
-            oMCoilRun_Round.Text = My.Resources.menu_round      '項目名
-            AddHandler oMCoilRun_Round.Click, AddressOf Me.RoundToolStripButton_Click
+            Dim subItemRound As New ToolStripMenuItem
+            subItemRound.Text = My.Resources.menu_round      '項目名
+            AddHandler subItemRound.Click, AddressOf Me.RoundToolStripButton_Click
 
             '　右クリックメニュー　四捨五入メニュー追加　【右クリックメニュー】
-            ContextMenuStrip1.Items.Add(oMCoilRun_Round)
+            ContextMenuStrip1.Items.Add(subItemRound)
 
         End If
 
