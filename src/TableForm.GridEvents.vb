@@ -235,7 +235,7 @@ ReLoop:
     End Sub
 
     ' Draws a line along each edge between a cell with a value and an idle cell.
-    Private Sub DataGridView1_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs)
+    Private Sub DataGridViewUserControl1_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs)
         If e.RowIndex < 0 Or e.ColumnIndex < 0 Then Exit Sub
         If idleArea(e.ColumnIndex, e.RowIndex, dataType) Then Exit Sub
         Dim left As Boolean = e.ColumnIndex > 0 AndAlso idleArea(e.ColumnIndex - 1, e.RowIndex, dataType)

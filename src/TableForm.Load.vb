@@ -53,9 +53,9 @@ Partial Public Class TableForm
         DataGridViewUserControl1 = New DataGridViewUserControl()
         'add new Datagridview to TableFrom because DataGridview object can not read by Visual Studio
         'As a result, DataGridview need to install on TableForm by VB program.
-        Dim RowStyle As New DataGridViewCellStyle
-        Dim ColStyle As New DataGridViewCellStyle
-        Dim GridStyle As New DataGridViewCellStyle
+        Dim ColumnHeaderStyle As New DataGridViewCellStyle
+        Dim CellStyle As New DataGridViewCellStyle
+        Dim RowHeaderStyle As New DataGridViewCellStyle
         ' This With block runs to the end of Load; Me inside it still means the form.
         With DataGridViewUserControl1
             .AllowUserToAddRows = False  'disable auto row add
@@ -63,38 +63,38 @@ Partial Public Class TableForm
             .AllowUserToResizeColumns = False  'disable col/row size change
             .AllowUserToResizeRows = False
             .BorderStyle = BorderStyle.None
-            RowStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
-            RowStyle.BackColor = Color.PaleGoldenrod
-            RowStyle.Font = New System.Drawing.Font("Calibri", 10.0!, System.Drawing.FontStyle.Bold)
-            RowStyle.ForeColor = System.Drawing.SystemColors.WindowText
-            RowStyle.SelectionBackColor = System.Drawing.Color.Black
-            RowStyle.SelectionForeColor = System.Drawing.SystemColors.HighlightText
-            RowStyle.WrapMode = DataGridViewTriState.[True]
-            .ColumnHeadersDefaultCellStyle = RowStyle
+            ColumnHeaderStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
+            ColumnHeaderStyle.BackColor = Color.PaleGoldenrod
+            ColumnHeaderStyle.Font = New System.Drawing.Font("Calibri", 10.0!, System.Drawing.FontStyle.Bold)
+            ColumnHeaderStyle.ForeColor = System.Drawing.SystemColors.WindowText
+            ColumnHeaderStyle.SelectionBackColor = System.Drawing.Color.Black
+            ColumnHeaderStyle.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+            ColumnHeaderStyle.WrapMode = DataGridViewTriState.[True]
+            .ColumnHeadersDefaultCellStyle = ColumnHeaderStyle
             .ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
-            ColStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
-            ColStyle.BackColor = SystemColors.Window
-            ColStyle.Font = New Font("Calibri", 10.0!)
-            ColStyle.ForeColor = SystemColors.ControlText
-            ColStyle.SelectionBackColor = System.Drawing.Color.LightBlue
-            ColStyle.SelectionForeColor = SystemColors.ControlText
-            ColStyle.WrapMode = DataGridViewTriState.[False]
-            .DefaultCellStyle = ColStyle
+            CellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
+            CellStyle.BackColor = SystemColors.Window
+            CellStyle.Font = New Font("Calibri", 10.0!)
+            CellStyle.ForeColor = SystemColors.ControlText
+            CellStyle.SelectionBackColor = System.Drawing.Color.LightBlue
+            CellStyle.SelectionForeColor = SystemColors.ControlText
+            CellStyle.WrapMode = DataGridViewTriState.[False]
+            .DefaultCellStyle = CellStyle
             .EnableHeadersVisualStyles = False
             .GridColor = SystemColors.ControlLight
             .Name = "DataGridViewUserControl1"
-            GridStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
-            GridStyle.BackColor = Color.PaleGoldenrod
-            GridStyle.Font = New Font("Calibri", 10.0!)
-            GridStyle.ForeColor = SystemColors.WindowText
-            GridStyle.SelectionBackColor = SystemColors.Highlight
-            GridStyle.SelectionForeColor = SystemColors.HighlightText
-            .RowHeadersDefaultCellStyle = GridStyle
+            RowHeaderStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
+            RowHeaderStyle.BackColor = Color.PaleGoldenrod
+            RowHeaderStyle.Font = New Font("Calibri", 10.0!)
+            RowHeaderStyle.ForeColor = SystemColors.WindowText
+            RowHeaderStyle.SelectionBackColor = SystemColors.Highlight
+            RowHeaderStyle.SelectionForeColor = SystemColors.HighlightText
+            .RowHeadersDefaultCellStyle = RowHeaderStyle
             .RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
             .RowTemplate.Height = 21
             .SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect
             .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
-            AddHandler .CellPainting, AddressOf DataGridView1_CellPainting  'for line draw
+            AddHandler .CellPainting, AddressOf DataGridViewUserControl1_CellPainting  'for line draw
             AddHandler .CellMouseClick, AddressOf DataGridViewUserControl1_CellMouseClick  'currently disable but delete requesite
             AddHandler .CellValueChanged, AddressOf DataGridViewUserControl1_CellValueChanged  'most important event
             AddHandler .DataError, AddressOf DataGridViewUserControl1_DataError
@@ -290,10 +290,10 @@ Partial Public Class TableForm
 
                 'headername load
                 j = 100
-                For Each cell As DataGridViewRow In DataGridViewUserControl1.Rows
+                For Each row As DataGridViewRow In DataGridViewUserControl1.Rows
                     ' Right(..., 4) pads each label to four characters: 100 gives "100%", 5 gives
                     ' "  5%". Rows run from 100% at row 0 down to 0% at row 20 in steps of 5.
-                    cell.HeaderCell.Value = Strings.Right("   " & j & "%", 4)
+                    row.HeaderCell.Value = Strings.Right("   " & j & "%", 4)
                     j = j - 5
                 Next
 
