@@ -162,15 +162,15 @@ Partial Public Class TableForm
     ''' rectangle that is not selected (PasteV leaves those cells as they are).
     ''' </summary>
     Private Sub CopyToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CopyCToolStripMenuItem.Click, CopyToolStripMenuItem.Click, CopyToolStripMenuItem2.Click, CopyToolStripMenuItem3.Click, CopyToolStripButton.Click
-        Dim dmy As DataGridView = DataGridViewUserControl1
+        Dim grid As DataGridView = DataGridViewUserControl1
         Dim i, j As Integer
         Dim x1 As Integer = SPDCOLUM(dataType)
         Dim x2 As Integer = -1
         Dim y1 As Integer = 21
         Dim y2 As Integer = -1
 
-        If dmy.SelectedCells.Count = 0 Then Exit Sub
-        For Each cell As DataGridViewCell In dmy.SelectedCells
+        If grid.SelectedCells.Count = 0 Then Exit Sub
+        For Each cell As DataGridViewCell In grid.SelectedCells
             x1 = Math.Min(x1, cell.ColumnIndex)
             x2 = Math.Max(x2, cell.ColumnIndex)
             y1 = Math.Min(y1, cell.RowIndex)
@@ -181,7 +181,7 @@ Partial Public Class TableForm
         For j = y1 To y2
             For i = x1 To x2
                 If i > x1 Then copyText.Append(vbTab)
-                If dmy.Item(i, j).Selected Then copyText.Append(CStr(dmy.Item(i, j).Value))
+                If grid.Item(i, j).Selected Then copyText.Append(CStr(grid.Item(i, j).Value))
             Next
             copyText.Append(vbCrLf)
         Next
@@ -262,7 +262,7 @@ ReLoop:
     ''' cell shows ContextMenuStrip1.
     ''' </summary>
     Private Sub DataGridViewUserControl1_CellMouseClick(ByVal sender As Object, ByVal e As DataGridViewCellMouseEventArgs)
-        Dim dmy As DataGridView = DataGridViewUserControl1
+        Dim grid As DataGridView = DataGridViewUserControl1
         Dim i As Integer
         Dim addTo As Boolean = (Control.ModifierKeys And Keys.Control) = Keys.Control
 
@@ -270,19 +270,19 @@ ReLoop:
             If Not addTo And Not (e.Button = MouseButtons.Right AndAlso Select_Col(e.ColumnIndex)) Then lineSelectClear()
             Select_Col(e.ColumnIndex) = True
             For i = 0 To 20
-                dmy.Item(e.ColumnIndex, i).Selected = True
+                grid.Item(e.ColumnIndex, i).Selected = True
             Next
             If e.Button = MouseButtons.Right Then ContextMenuStrip2.Show(Cursor.Position)
         ElseIf e.ColumnIndex < 0 And e.RowIndex >= 0 Then
             If Not addTo And Not (e.Button = MouseButtons.Right AndAlso Select_Row(e.RowIndex)) Then lineSelectClear()
             Select_Row(e.RowIndex) = True
             For i = 0 To SPDCOLUM(dataType) - 1
-                dmy.Item(i, e.RowIndex).Selected = True
+                grid.Item(i, e.RowIndex).Selected = True
             Next
             If e.Button = MouseButtons.Right Then ContextMenuStrip3.Show(Cursor.Position)
         ElseIf e.ColumnIndex >= 0 And e.RowIndex >= 0 Then
             If e.Button = MouseButtons.Right Then
-                If Not dmy.Item(e.ColumnIndex, e.RowIndex).Selected Then dmy.CurrentCell = dmy.Item(e.ColumnIndex, e.RowIndex)
+                If Not grid.Item(e.ColumnIndex, e.RowIndex).Selected Then grid.CurrentCell = grid.Item(e.ColumnIndex, e.RowIndex)
                 ContextMenuStrip1.Show(Cursor.Position)
             ElseIf Not addTo Then
                 ' A plain click selects cells again, so no whole line stays flagged.

@@ -9,7 +9,7 @@ Partial Public Class TableForm
     Private Sub PasteVToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PastePToolStripMenuItem.Click, PasteToolStripMenuItem.Click, PasteToolStripMenuItem2.Click, PasteToolStripMenuItem3.Click, PasteToolStripButton.Click
         Dim i, j As Object
         Dim setdata As Decimal 'Decimal型取得実体
-        Dim dmy As DataGridView = DataGridViewUserControl1
+        Dim grid As DataGridView = DataGridViewUserControl1
         ' selectedColumn is indexed by row (0 to 20) and selectedLine by column, so each array
         ' holds one flag per target line.
         Dim selectedColumn(20) As Boolean
@@ -39,10 +39,10 @@ Partial Public Class TableForm
 
         ' The grouped paste runs when any cell is selected, or when there is no current cell.
         ' The single-cell branch runs only with a current cell and an empty selection.
-        If dmy.SelectedCells.Count >= 1 Or dmy.CurrentCell Is Nothing Then
+        If grid.SelectedCells.Count >= 1 Or grid.CurrentCell Is Nothing Then
 
             'Multi-select paste
-            If dmy.SelectedCells.Count = 0 Then
+            If grid.SelectedCells.Count = 0 Then
                 MessageBox.Show(My.Resources.paste_notselect, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
@@ -54,7 +54,7 @@ Partial Public Class TableForm
             '選択されている最初のセルを探す
             For j = 0 To 20
                 For i = 0 To Appsetting.SPDCOLUM(dataType) - 1
-                    If dmy.Item(i, j).selected Then
+                    If grid.Item(i, j).selected Then
                         ColumnIndexStart = i
                         LineIndexStart = j
                         Exit For
@@ -112,7 +112,7 @@ Partial Public Class TableForm
                 For j = 0 To 20
                     Dim flagLine As Integer = 0
                     For i = 0 To Appsetting.SPDCOLUM(dataType) - 1
-                        If dmy.Item(i, j).selected Then
+                        If grid.Item(i, j).selected Then
                             flagLine += 1
                         End If
                     Next
@@ -136,7 +136,7 @@ Partial Public Class TableForm
                 For i = 0 To Appsetting.SPDCOLUM(dataType) - 1
                     Dim flagLine As Integer = 0
                     For j = 0 To 20
-                        If dmy.Item(i, j).selected Then
+                        If grid.Item(i, j).selected Then
                             flagLine += 1
                         End If
                     Next
@@ -196,8 +196,8 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
                             If SelectColumnCount > 0 Then '選択行すべてに書き込み
                                 For j = 0 To 20
                                     If selectedColumn(j) Then
-                                        dmy.Item(ColumnCount, j).Value = setdata
-                                        dmy.Item(ColumnCount, j).Style.BackColor = igtocolorWithArea(ColumnCount, j, Appsetting.tableColor_saturation, dataType)
+                                        grid.Item(ColumnCount, j).Value = setdata
+                                        grid.Item(ColumnCount, j).Style.BackColor = igtocolorWithArea(ColumnCount, j, Appsetting.tableColor_saturation, dataType)
                                     End If
                                 Next
                             ElseIf SelectLineCount > 0 Then '選択列すべてに書き込み
@@ -206,14 +206,14 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
                                         ' Pasted line k goes to row k of each selected column,
                                         ' always starting at row 0, not at the selection's
                                         ' first row.
-                                        dmy.Item(i, LineCount).value = setdata
-                                        dmy.Item(i, LineCount).style.backcolor = igtocolorWithArea(i, LineCount, Appsetting.tableColor_saturation, dataType)
+                                        grid.Item(i, LineCount).value = setdata
+                                        grid.Item(i, LineCount).style.backcolor = igtocolorWithArea(i, LineCount, Appsetting.tableColor_saturation, dataType)
                                     End If
                                 Next
                             ElseIf ColumnIndexStart + ColumnCount <= Appsetting.SPDCOLUM(dataType) - 1 And LineIndexStart + LineCount <= 20 Then
                                 '開始セルからの貼り付け(範囲内のみ)
-                                dmy.Item(ColumnIndexStart + ColumnCount, LineIndexStart + LineCount).Value = setdata
-                                dmy.Item(ColumnIndexStart + ColumnCount, LineIndexStart + LineCount).Style.BackColor = igtocolorWithArea(ColumnIndexStart + ColumnCount, LineIndexStart + LineCount, Appsetting.tableColor_saturation, dataType)
+                                grid.Item(ColumnIndexStart + ColumnCount, LineIndexStart + LineCount).Value = setdata
+                                grid.Item(ColumnIndexStart + ColumnCount, LineIndexStart + LineCount).Style.BackColor = igtocolorWithArea(ColumnIndexStart + ColumnCount, LineIndexStart + LineCount, Appsetting.tableColor_saturation, dataType)
                             End If
 
                         End If
@@ -234,7 +234,7 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
 
             ' Whole rows are pasted from the current row downward. The current cell's column
             ' is ignored.
-            Dim LineIndexStart As Integer = dmy.CurrentCell.RowIndex 'この段階で スタートラインを求める
+            Dim LineIndexStart As Integer = grid.CurrentCell.RowIndex 'この段階で スタートラインを求める
 
             For Each data1 As String In pasteString
 
@@ -242,12 +242,12 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
 
                 ' The field count is checked line by line, so lines already written stay
                 ' written when a later line fails this check.
-                If dataSPD.Length <> dmy.ColumnCount Then
+                If dataSPD.Length <> grid.ColumnCount Then
                     MessageBox.Show(My.Resources.paste_notcolum, My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
 
-                Dim dataGridRow As DataGridViewRow = dmy.Rows(LineIndexStart)
+                Dim dataGridRow As DataGridViewRow = grid.Rows(LineIndexStart)
 
                 '先頭の値が不正なら中断
                 If Decimal.TryParse(dataSPD(0), System.Globalization.NumberStyles.AllowDecimalPoint Or _
@@ -304,7 +304,7 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
                 LineIndexStart += 1
 
                 ' Lines beyond the last grid row are dropped.
-                If LineIndexStart >= dmy.RowCount Then
+                If LineIndexStart >= grid.RowCount Then
 
                     Exit For
 
@@ -331,7 +331,7 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
     Public Sub magnifications(ByVal menu As ToolStripMenuItem)
 
         'サブメニュー用
-        Dim dmy As DataGridView = DataGridViewUserControl1
+        Dim grid As DataGridView = DataGridViewUserControl1
         Dim multi_count '選択範囲の数を一時的に記録する用
 
         Dim VALUE_MINvalue As Decimal = ModelSetting.VALUE_MIN(dataType)
@@ -347,21 +347,21 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
         ' unchanged. The product is rounded to steps of 1/MAP_POINTADJUST_COMPLEMENT by CInt,
         ' which rounds halves to even. With a complement of 10, 12.34 times 1.5 gives 18.51,
         ' then 185.1, then 185, then 18.5. Clamping comes after rounding.
-        For multi_count = 0 To dmy.SelectedCells.Count - 1
+        For multi_count = 0 To grid.SelectedCells.Count - 1
 
-            If idleArea(dmy.SelectedCells(multi_count).ColumnIndex, dmy.SelectedCells(multi_count).RowIndex, dataType) Then Continue For
+            If idleArea(grid.SelectedCells(multi_count).ColumnIndex, grid.SelectedCells(multi_count).RowIndex, dataType) Then Continue For
 
             'セルへの書き込み
-            dmy.SelectedCells(multi_count).Value = CInt((dmy.SelectedCells(multi_count).Value * Convert.ToDecimal(menu.Text.Remove(0, 1))) * Appsetting.MAP_POINTADJUST_COMPLEMENT(dataType)) / Appsetting.MAP_POINTADJUST_COMPLEMENT(dataType)
+            grid.SelectedCells(multi_count).Value = CInt((grid.SelectedCells(multi_count).Value * Convert.ToDecimal(menu.Text.Remove(0, 1))) * Appsetting.MAP_POINTADJUST_COMPLEMENT(dataType)) / Appsetting.MAP_POINTADJUST_COMPLEMENT(dataType)
             'セルカラーは計算後,調節後に設定
-            If dmy.SelectedCells(multi_count).Value > VALUE_MAXvalue Then
-                dmy.SelectedCells(multi_count).Value = VALUE_MAXvalue
+            If grid.SelectedCells(multi_count).Value > VALUE_MAXvalue Then
+                grid.SelectedCells(multi_count).Value = VALUE_MAXvalue
             End If
-            If dmy.SelectedCells(multi_count).Value < VALUE_MINvalue Then
-                dmy.SelectedCells(multi_count).Value = VALUE_MINvalue
+            If grid.SelectedCells(multi_count).Value < VALUE_MINvalue Then
+                grid.SelectedCells(multi_count).Value = VALUE_MINvalue
             End If
 
-            dmy.SelectedCells(multi_count).Style.BackColor = igtocolorWithArea(dmy.SelectedCells(multi_count).ColumnIndex, dmy.SelectedCells(multi_count).RowIndex, Appsetting.tableColor_saturation, dataType)
+            grid.SelectedCells(multi_count).Style.BackColor = igtocolorWithArea(grid.SelectedCells(multi_count).ColumnIndex, grid.SelectedCells(multi_count).RowIndex, Appsetting.tableColor_saturation, dataType)
         Next
 
         refreshDisable = False
@@ -381,7 +381,7 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
         saveUndoBuffer()
 
         'サブメニュー用
-        Dim dmy As DataGridView = DataGridViewUserControl1
+        Dim grid As DataGridView = DataGridViewUserControl1
 
         Dim multi_count '選択範囲の数を一時的に記録する用
 
@@ -392,20 +392,20 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
 
         ' The menu text minus its first character is added without rounding, then the result
         ' is clamped to the model limits. Cells for which idleArea is True are skipped.
-        For multi_count = 0 To dmy.SelectedCells.Count - 1
-            If idleArea(dmy.SelectedCells(multi_count).ColumnIndex, dmy.SelectedCells(multi_count).RowIndex, dataType) Then Continue For
+        For multi_count = 0 To grid.SelectedCells.Count - 1
+            If idleArea(grid.SelectedCells(multi_count).ColumnIndex, grid.SelectedCells(multi_count).RowIndex, dataType) Then Continue For
 
             'セルへの書き込み
-            dmy.SelectedCells(multi_count).Value = dmy.SelectedCells(multi_count).Value + Convert.ToDecimal(menu.Text.Remove(0, 1))
+            grid.SelectedCells(multi_count).Value = grid.SelectedCells(multi_count).Value + Convert.ToDecimal(menu.Text.Remove(0, 1))
 
-            If dmy.SelectedCells(multi_count).Value > VALUE_MAXvalue Then
-                dmy.SelectedCells(multi_count).Value = VALUE_MAXvalue
+            If grid.SelectedCells(multi_count).Value > VALUE_MAXvalue Then
+                grid.SelectedCells(multi_count).Value = VALUE_MAXvalue
             End If
-            If dmy.SelectedCells(multi_count).Value < VALUE_MINvalue Then
-                dmy.SelectedCells(multi_count).Value = VALUE_MINvalue
+            If grid.SelectedCells(multi_count).Value < VALUE_MINvalue Then
+                grid.SelectedCells(multi_count).Value = VALUE_MINvalue
             End If
 
-            dmy.SelectedCells(multi_count).Style.BackColor = igtocolorWithArea(dmy.SelectedCells(multi_count).ColumnIndex, dmy.SelectedCells(multi_count).RowIndex, Appsetting.tableColor_saturation, dataType)
+            grid.SelectedCells(multi_count).Style.BackColor = igtocolorWithArea(grid.SelectedCells(multi_count).ColumnIndex, grid.SelectedCells(multi_count).RowIndex, Appsetting.tableColor_saturation, dataType)
         Next
 
 
@@ -424,7 +424,7 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
     Public Sub decrease(ByVal menu As ToolStripMenuItem)
 
         'サブメニュー用
-        Dim dmy As DataGridView = DataGridViewUserControl1
+        Dim grid As DataGridView = DataGridViewUserControl1
         Dim multi_count '選択範囲の数を一時的に記録する用
 
         Dim VALUE_MINvalue As Decimal = ModelSetting.VALUE_MIN(dataType)
@@ -437,22 +437,22 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
 
         ' The menu value is subtracted, then the result is clamped to the model limits. Cells
         ' for which idleArea is True are skipped.
-        For multi_count = 0 To dmy.SelectedCells.Count - 1
-            If idleArea(dmy.SelectedCells(multi_count).ColumnIndex, dmy.SelectedCells(multi_count).RowIndex, dataType) Then Continue For
+        For multi_count = 0 To grid.SelectedCells.Count - 1
+            If idleArea(grid.SelectedCells(multi_count).ColumnIndex, grid.SelectedCells(multi_count).RowIndex, dataType) Then Continue For
 
             'セルへの書き込み
-            dmy.SelectedCells(multi_count).Value = dmy.SelectedCells(multi_count).Value - Convert.ToDecimal(menu.Text.Remove(0, 1))
+            grid.SelectedCells(multi_count).Value = grid.SelectedCells(multi_count).Value - Convert.ToDecimal(menu.Text.Remove(0, 1))
 
-            dmy.SelectedCells(multi_count).Style.BackColor = igtocolorWithArea(dmy.SelectedCells(multi_count).ColumnIndex, dmy.SelectedCells(multi_count).RowIndex, Appsetting.tableColor_saturation, dataType)
+            grid.SelectedCells(multi_count).Style.BackColor = igtocolorWithArea(grid.SelectedCells(multi_count).ColumnIndex, grid.SelectedCells(multi_count).RowIndex, Appsetting.tableColor_saturation, dataType)
 
-            If dmy.SelectedCells(multi_count).Value > VALUE_MAXvalue Then
-                dmy.SelectedCells(multi_count).Value = VALUE_MAXvalue
+            If grid.SelectedCells(multi_count).Value > VALUE_MAXvalue Then
+                grid.SelectedCells(multi_count).Value = VALUE_MAXvalue
             End If
-            If dmy.SelectedCells(multi_count).Value < VALUE_MINvalue Then
-                dmy.SelectedCells(multi_count).Value = VALUE_MINvalue
+            If grid.SelectedCells(multi_count).Value < VALUE_MINvalue Then
+                grid.SelectedCells(multi_count).Value = VALUE_MINvalue
             End If
 
-            dmy.SelectedCells(multi_count).Style.BackColor = igtocolorWithArea(dmy.SelectedCells(multi_count).ColumnIndex, dmy.SelectedCells(multi_count).RowIndex, Appsetting.tableColor_saturation, dataType)
+            grid.SelectedCells(multi_count).Style.BackColor = igtocolorWithArea(grid.SelectedCells(multi_count).ColumnIndex, grid.SelectedCells(multi_count).RowIndex, Appsetting.tableColor_saturation, dataType)
 
         Next
 
@@ -464,7 +464,7 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
     End Sub
 
     Public Function ValueSet(ByVal valtext As String) As Boolean
-        Dim dmy As DataGridView = DataGridViewUserControl1
+        Dim grid As DataGridView = DataGridViewUserControl1
         Dim multi_count '一時的に範囲数を記録する
 
         Dim VALUE_MINvalue As Decimal = ModelSetting.VALUE_MIN(dataType)
@@ -493,10 +493,10 @@ System.Globalization.NumberStyles.AllowExponent, Nothing, setdata) Then
             refreshDisable = True
 
             'セルへの書き込み
-            For multi_count = 0 To dmy.SelectedCells.Count - 1
-                If idleArea(dmy.SelectedCells(multi_count).ColumnIndex, dmy.SelectedCells(multi_count).RowIndex, dataType) Then Continue For
-                dmy.SelectedCells(multi_count).Value = num
-                dmy.SelectedCells(multi_count).Style.BackColor = igtocolorWithArea(dmy.SelectedCells(multi_count).ColumnIndex, dmy.SelectedCells(multi_count).RowIndex, Appsetting.tableColor_saturation, dataType)
+            For multi_count = 0 To grid.SelectedCells.Count - 1
+                If idleArea(grid.SelectedCells(multi_count).ColumnIndex, grid.SelectedCells(multi_count).RowIndex, dataType) Then Continue For
+                grid.SelectedCells(multi_count).Value = num
+                grid.SelectedCells(multi_count).Style.BackColor = igtocolorWithArea(grid.SelectedCells(multi_count).ColumnIndex, grid.SelectedCells(multi_count).RowIndex, Appsetting.tableColor_saturation, dataType)
             Next
 
             refreshDisable = False
