@@ -50,7 +50,7 @@ Partial Public Class Form1
                 mapselectform.mapname = Appsetting.MAP_NAME(dtype)
                 mapselectform.check = 0
                 If mapselectform.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-                    data2Select = CInt(mapselectform.result)
+                    data2Select = mapselectform.result
                 Else
                     mapselectform.Dispose()
                     Return False
@@ -245,7 +245,7 @@ Partial Public Class Form1
             mapselectform.mapname = Appsetting.PUMP_NAME
             mapselectform.check = 0
             If mapselectform.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-                data2Select = CInt(mapselectform.result)
+                data2Select = mapselectform.result
             Else
                 mapselectform.Dispose()
                 Return False
@@ -382,7 +382,7 @@ Partial Public Class Form1
                 mapselectform.mapname = Appsetting.MAP_NAME(dtype)
                 mapselectform.check = 0
                 If mapselectform.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-                    data2Select = CInt(mapselectform.result)
+                    data2Select = mapselectform.result
                 Else
                     mapselectform.Dispose()
                     Return False

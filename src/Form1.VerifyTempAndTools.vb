@@ -37,7 +37,7 @@ Partial Public Class Form1
                     mfrm.mapname = MAP_NAME(childFrm.dataType)
                     mfrm.check = childFrm.writedmap
                     If mfrm.ShowDialog = DialogResult.OK Then
-                        childFrm.writedmap = CInt(mfrm.result)
+                        childFrm.writedmap = mfrm.result
                     Else
                         mfrm.Dispose()
                         Return False
