@@ -32,7 +32,7 @@ Partial Public Class Form1
         Dim comment, comment2, comment3 As String
         Dim de_temp As String
 
-        '1-1 機能設定読込
+        '機能設定読込
         If Appsetting.MAP_BANK_1(dtype) <> 0 Then
             ' Every later index into readTemp expects it to hold the bytes of the most recent
             ' readdata call. Bytes 16-17 must therefore be decoded before the map read below.
@@ -77,7 +77,7 @@ Partial Public Class Form1
         ReDim subform2(Appsetting.SUBFORM2_COLUM(dtype))
         ReDim subform3(Appsetting.SUBFORM3_COLUM(dtype))
 
-        '2-1 マップデータ読込
+        'マップデータ読込
         ' １ｋバイトまで読み込む必要あり
         If Appsetting.SPDCOLUM(dtype) > 32 Then
             If readdata(My.Resources.title_data_read, {BaseEEpromAddr, BaseEEpromAddr + 1024, i32BaseEEpromAddr, i32BaseEEpromAddr + 1024}) = False Then
@@ -130,7 +130,7 @@ Partial Public Class Form1
         Next de_ser_x
         If ModelSetting.SUBFORM_FLAG(dtype) Then
             For de_ser_SubX = 0 To Appsetting.SUBFORM_COLUM(dtype) - 1
-                '2-3 SUBFORMデータ読込
+                'SUBFORMデータ読込
                 If de_ser_SubX < 32 Then
                     data16 = (CInt(readTemp((de_ser_SubX) * 2 + 1344)) * 256 + CInt(readTemp((de_ser_SubX) * 2 + 1344 + 1)))
                 Else
@@ -233,7 +233,7 @@ Partial Public Class Form1
         Dim databuf As Decimal
         Dim de_ser_x As Integer
 
-        '1-1 機能設定読込
+        '機能設定読込
         Dim mapselectform As MapSelectForm
         If readdata(My.Resources.title_setting_read, {Appsetting.SETTING_BANK}) = False Then
             Return False
@@ -264,7 +264,7 @@ Partial Public Class Form1
 
         End If
 
-        '2-1 マップデータ読込
+        'マップデータ読込
         If readdata(My.Resources.title_data_read, {pumpAddress}) = False Then
             Return False
         End If
@@ -368,7 +368,7 @@ Partial Public Class Form1
         Dim databuf As Decimal
 
 
-        '1-1 機能設定読込
+        '機能設定読込
         If Appsetting.MAP_BANK_1(dtype) <> 0 Then
             If readdata(My.Resources.title_setting_read, {Appsetting.SETTING_BANK}) = False Then
                 Return False
@@ -402,7 +402,7 @@ Partial Public Class Form1
 
         ReDim mapdata(Appsetting.SPDCOLUM(dtype))
 
-        '2-1 マップデータ読込
+        'マップデータ読込
         If readdata(My.Resources.title_data_read, {Base2EEpromAddr}) = False Then
             Return False
         End If

@@ -141,7 +141,7 @@ Partial Public Class Form1
         End If
 
 
-        'Step doWrite 56-59: Compare Version
+        'Compare Version
         spddegree = ByteToString(512, 32).TrimEnd(vbNullChar, " ")
         ' Text fields are fixed-width blocks. Trailing NULs and spaces are trimmed before
         ' comparing, so padding never causes a mismatch.
@@ -151,7 +151,7 @@ Partial Public Class Form1
             message &= vbLf & "Version: OK"
         End If
 
-        'Step doWrite 60-63: Compare Model
+        'Compare Model
         spddegree = ByteToString(544, 32).TrimEnd(vbNullChar, " ")
         If childFrm.model <> spddegree Then
             warningtxt &= vbLf & "Model: Data=" & childFrm.model & " Read=" & spddegree
@@ -159,7 +159,7 @@ Partial Public Class Form1
             message &= vbLf & "Model: OK"
         End If
 
-        'Step doWrite 64-67: Compare WriteDate
+        'Compare WriteDate
         spddegree = ByteToString(576, 32).TrimEnd(vbNullChar, " ")
         If childFrm.writedate <> spddegree Then
             warningtxt &= vbLf & "Write Date: Data=" & childFrm.writedate & " Read=" & spddegree
@@ -167,7 +167,7 @@ Partial Public Class Form1
             message &= vbLf & "Write Date: OK"
         End If
 
-        'Step doWrite 68-71: Compare Data type
+        'Compare Data type
         spddegree = ByteToString(608, 32).TrimEnd(vbNullChar, " ")
         If Appsetting.DATATYPE_CONST(childFrm.dataType) <> spddegree Then
             warningtxt &= vbLf & "Data type: Data=" & Appsetting.DATATYPE_CONST(childFrm.dataType) & " Read=" & spddegree
@@ -175,7 +175,7 @@ Partial Public Class Form1
             message &= vbLf & "Data type: OK"
         End If
 
-        'Step doWrite 72-103: Compare FileName
+        'Compare FileName
         spddegree = ByteToString(640, 128).TrimEnd(vbNullChar, " ")
         ' File name uses a 128-byte block and comment a 256-byte block, unlike the 32-byte fields
         ' above.
@@ -185,7 +185,7 @@ Partial Public Class Form1
             message &= vbLf & "File Name: OK"
         End If
 
-        'Step doWrite 104-159: Compare Comment
+        'Compare Comment
         spddegree = ByteToString(768, 256).TrimEnd(vbNullChar, " ")
         If childFrm.comment <> spddegree Then
             warningtxt &= vbLf & "Comment: Data=" & childFrm.comment & " Read=" & spddegree
@@ -297,7 +297,7 @@ Partial Public Class Form1
             errortxt &= vbLf & "Close Cam Angle = " & camdegree
         End If
 
-        'Step doWrite 56-59: Compare Version
+        'Compare Version
         spddegree = ByteToString(512, 32).TrimEnd(vbNullChar, " ")
         If version <> spddegree Then
             warningtxt &= vbLf & "Version: Data=" & version & " Read=" & spddegree
@@ -305,7 +305,7 @@ Partial Public Class Form1
             message &= vbLf & "Version: OK"
         End If
 
-        'Step doWrite 60-63: Compare Model
+        'Compare Model
         spddegree = ByteToString(544, 32).TrimEnd(vbNullChar, " ")
         If model <> spddegree Then
             warningtxt &= vbLf & "Model: Data=" & model & " Read=" & spddegree
@@ -313,7 +313,7 @@ Partial Public Class Form1
             message &= vbLf & "Model: OK"
         End If
 
-        'Step doWrite 64-67: Compare WriteDate
+        'Compare WriteDate
         spddegree = ByteToString(576, 32).TrimEnd(vbNullChar, " ")
         ' In batch mode a differing write date is never flagged and is reported as OK.
         If writedate <> spddegree And Not batch Then
@@ -322,7 +322,7 @@ Partial Public Class Form1
             message &= vbLf & "Write Date: OK"
         End If
 
-        'Step doWrite 68-71: Compare Data type
+        'Compare Data type
         spddegree = ByteToString(608, 32).TrimEnd(vbNullChar, " ")
         If Appsetting.DATATYPE_CONST(datatype) <> spddegree Then
             warningtxt &= vbLf & "Data type: Data=" & Appsetting.DATATYPE_CONST(datatype) & " Read=" & spddegree
@@ -330,7 +330,7 @@ Partial Public Class Form1
             message &= vbLf & "Data type: OK"
         End If
 
-        'Step doWrite 72-103: Compare FileName
+        'Compare FileName
         spddegree = ByteToString(640, 128).TrimEnd(vbNullChar, " ")
         If filename <> spddegree Then
             warningtxt &= vbLf & "File Name: Data=" & filename & " Read=" & spddegree
@@ -338,7 +338,7 @@ Partial Public Class Form1
             message &= vbLf & "File Name: OK"
         End If
 
-        'Step doWrite 104-159: Compare Comment
+        'Compare Comment
         spddegree = ByteToString(768, 256).TrimEnd(vbNullChar, " ")
         If comment <> spddegree Then
             warningtxt &= vbLf & "Comment: Data=" & comment & " Read=" & spddegree
