@@ -429,7 +429,7 @@ Partial Public Class Form1
 
             mapdata(de_ser_X) = databuf
         Next de_ser_X
-        ' The closed angle is a signed word in tenths at bytes 64-65. For example, a raw 65486
+        ' The open angle is a signed word in tenths at bytes 64-65. For example, a raw 65486
         ' becomes -50 and then -5.0.
         data16 = (CInt(readTemp(64)) * 256 + CInt(readTemp(64 + 1)))
 
@@ -447,9 +447,9 @@ Partial Public Class Form1
             databuf = 180
         End If
 
-        ClosedAngle = databuf
+        OpenAngle = databuf
 
-        ' The open angle uses the same encoding at bytes 66-67.
+        ' The closed angle uses the same encoding at bytes 66-67.
         data16 = (CInt(readTemp(66)) * 256 + CInt(readTemp(66 + 1)))
 
         databuf = CDec(data16)
@@ -466,7 +466,7 @@ Partial Public Class Form1
             databuf = 180
         End If
 
-        OpenAngle = databuf
+        ClosedAngle = databuf
 
         ' These use the same text slot layout as the pump block, ending at 768 + 256 = 1024.
         sub_unit = ByteToString(512, 32).Trim(vbNullChar, " ")
@@ -476,7 +476,7 @@ Partial Public Class Form1
         ign_comment = ByteToString(640, 128).Trim(vbNullChar, " ")
         Dim map_comment = ByteToString(768, 256).Trim(vbNullChar, " ")
 
-        timingForm_Create(mapdata, ClosedAngle, OpenAngle, dtype, sub_mn.TrimEnd(), ign_comment.TrimEnd(), "", sub_munit.TrimEnd(), "", sub_unit.TrimEnd(), sub_mformat.TrimEnd(), map_comment.TrimEnd())
+        timingForm_Create(mapdata, OpenAngle, ClosedAngle, dtype, sub_mn.TrimEnd(), ign_comment.TrimEnd(), "", sub_munit.TrimEnd(), "", sub_unit.TrimEnd(), sub_mformat.TrimEnd(), map_comment.TrimEnd())
 
         Return True
 
