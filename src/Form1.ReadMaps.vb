@@ -20,7 +20,7 @@ Partial Public Class Form1
         Dim BaseEEpromAddr As Integer
         Dim mapdata(,) As Decimal
         Dim subform(), subform2(), subform3() As Decimal
-        Dim sub_mn As String
+        Dim writedate As String
 
         Dim data16 As Integer
         Dim data2Select As Integer = 0
@@ -29,8 +29,8 @@ Partial Public Class Form1
         Dim databuf, subdata, subdata2, subdata3 As Decimal
         Dim de_ser_SubX, de_ser_SubX2, de_ser_SubX3 As Integer
         Dim de_ser_x As Integer
-        Dim comment, comment2, comment3 As String
-        Dim de_temp As String
+        Dim typestring, model, version As String
+        Dim filename As String
 
         '機能設定読込
         If Appsetting.MAP_BANK_1(dtype) <> 0 Then
@@ -200,14 +200,14 @@ Partial Public Class Form1
 
         ' The text fields follow the numeric tables as fixed-width, NUL-padded slots. The last one
         ' ends at 1792 + 256 = 2048.
-        comment3 = ByteToString(1536, 32).Trim(vbNullChar, " ")
-        comment2 = ByteToString(1568, 32).Trim(vbNullChar, " ")
-        sub_mn = ByteToString(1600, 32).Trim(vbNullChar, " ")
-        comment = ByteToString(1632, 32).Trim(vbNullChar, " ")
-        de_temp = ByteToString(1664, 128).Trim(vbNullChar, " ")
+        version = ByteToString(1536, 32).Trim(vbNullChar, " ")
+        model = ByteToString(1568, 32).Trim(vbNullChar, " ")
+        writedate = ByteToString(1600, 32).Trim(vbNullChar, " ")
+        typestring = ByteToString(1632, 32).Trim(vbNullChar, " ")
+        filename = ByteToString(1664, 128).Trim(vbNullChar, " ")
 
         map_comment = ByteToString(1792, 256).Trim(vbNullChar, " ")
-        tableForm_Create(mapdata, subform, subform2, subform3, dtype, comment.TrimEnd(), de_temp.TrimEnd(), "", sub_mn.TrimEnd(), "", comment3.TrimEnd(), comment2.TrimEnd(), map_comment.TrimEnd())
+        tableForm_Create(mapdata, subform, subform2, subform3, dtype, typestring.TrimEnd(), filename.TrimEnd(), "", writedate.TrimEnd(), "", version.TrimEnd(), model.TrimEnd(), map_comment.TrimEnd())
         Return True
     End Function
     ''' <summary>
@@ -224,7 +224,7 @@ Partial Public Class Form1
 
         Dim pumpdata(,) As Decimal
         Dim enrichdata() As Decimal
-        Dim enrich1 As Decimal
+        Dim between As Decimal
         Dim s_pump, crank_pump, crank_timing As Decimal
         Dim s_pump_Valve, crank_timing_ena As Integer
         Dim de_ser_VMap, de_ser_VSpd As Integer
@@ -284,7 +284,7 @@ Partial Public Class Form1
         If crank_pump > 5000 Then
             crank_pump = 5000
         End If
-        enrich1 = crank_pump / 1000
+        between = crank_pump / 1000
 
         crank_timing = CDec(CInt(readTemp(6)) * 256 + CInt(readTemp(7)))
         If crank_timing = 1 Then
@@ -332,16 +332,16 @@ Partial Public Class Form1
             enrichdata(de_ser_x) = databuf
         Next de_ser_x
 
-        Dim sub_unit, sub_mn, comment, sub_mformat, sub_munit As String
+        Dim version, datatype, filename, model, writedate As String
         ' The pump text fields fill bytes 512..1023, since 768 + 256 = 1024.
-        sub_unit = ByteToString(512, 32).Trim(vbNullChar, " ")
-        sub_mformat = ByteToString(544, 32).Trim(vbNullChar, " ")
-        sub_munit = ByteToString(576, 32).Trim(vbNullChar, " ")
-        sub_mn = ByteToString(608, 32).Trim(vbNullChar, " ")
-        comment = ByteToString(640, 128).Trim(vbNullChar, " ")
+        version = ByteToString(512, 32).Trim(vbNullChar, " ")
+        model = ByteToString(544, 32).Trim(vbNullChar, " ")
+        writedate = ByteToString(576, 32).Trim(vbNullChar, " ")
+        datatype = ByteToString(608, 32).Trim(vbNullChar, " ")
+        filename = ByteToString(640, 128).Trim(vbNullChar, " ")
         Dim p_comment = ByteToString(768, 256).Trim(vbNullChar, " ")
 
-        pumpForm_Create(pumpdata, enrichdata, s_pump_Valve, enrich1, crank_timing_ena, sub_mn.TrimEnd(), comment.TrimEnd(), "", sub_munit.TrimEnd(), "", sub_unit.TrimEnd(), sub_mformat.TrimEnd(), p_comment.TrimEnd())
+        pumpForm_Create(pumpdata, enrichdata, s_pump_Valve, between, crank_timing_ena, datatype.TrimEnd(), filename.TrimEnd(), "", writedate.TrimEnd(), "", version.TrimEnd(), model.TrimEnd(), p_comment.TrimEnd())
         Return True
     End Function
     ''' <summary>
@@ -355,12 +355,12 @@ Partial Public Class Form1
             End If
         End If
 
-        Dim ign_comment As String
+        Dim filename As String
         Dim Base2EEpromAddr As Integer
         Dim OpenAngle, ClosedAngle As Decimal
         Dim mapdata() As Decimal
-        Dim sub_mn As String
-        Dim sub_munit, sub_mformat, sub_unit As String
+        Dim typestring As String
+        Dim writedate, model, version As String
 
         Dim data16 As Integer
         Dim data2Select As Integer = 0
@@ -469,14 +469,14 @@ Partial Public Class Form1
         ClosedAngle = databuf
 
         ' These use the same text slot layout as the pump block, ending at 768 + 256 = 1024.
-        sub_unit = ByteToString(512, 32).Trim(vbNullChar, " ")
-        sub_mformat = ByteToString(544, 32).Trim(vbNullChar, " ")
-        sub_munit = ByteToString(576, 32).Trim(vbNullChar, " ")
-        sub_mn = ByteToString(608, 32).Trim(vbNullChar, " ")
-        ign_comment = ByteToString(640, 128).Trim(vbNullChar, " ")
+        version = ByteToString(512, 32).Trim(vbNullChar, " ")
+        model = ByteToString(544, 32).Trim(vbNullChar, " ")
+        writedate = ByteToString(576, 32).Trim(vbNullChar, " ")
+        typestring = ByteToString(608, 32).Trim(vbNullChar, " ")
+        filename = ByteToString(640, 128).Trim(vbNullChar, " ")
         Dim map_comment = ByteToString(768, 256).Trim(vbNullChar, " ")
 
-        timingForm_Create(mapdata, OpenAngle, ClosedAngle, dtype, sub_mn.TrimEnd(), ign_comment.TrimEnd(), "", sub_munit.TrimEnd(), "", sub_unit.TrimEnd(), sub_mformat.TrimEnd(), map_comment.TrimEnd())
+        timingForm_Create(mapdata, OpenAngle, ClosedAngle, dtype, typestring.TrimEnd(), filename.TrimEnd(), "", writedate.TrimEnd(), "", version.TrimEnd(), model.TrimEnd(), map_comment.TrimEnd())
 
         Return True
 
