@@ -193,7 +193,7 @@ Partial Public Class Form1
             message &= vbLf & "Comment: OK"
         End If
 
-        'Final: Display MessageBox Since Each Step is read Differently. But take as same as considering each step independently. 
+        'Display MessageBox Since Each Step is read Differently. But take as same as considering each step independently. 
         If errortxt <> "" And warningtxt <> "" Then
             ' With both errors and warnings, a single error box lists all of them. The success box
             ' appears only when there are none.
@@ -346,7 +346,7 @@ Partial Public Class Form1
             message &= vbLf & "Comment: OK"
         End If
 
-        'Final: Display MessageBox Since Each Step is read Differently. But take as same as considering each step independently. 
+        'Display MessageBox Since Each Step is read Differently. But take as same as considering each step independently. 
         If errortxt <> "" And warningtxt <> "" Then
             MessageBox.Show(Appsetting.MAP_NAME(datatype) & vbLf & message & vbLf & vbLf & My.Resources.Resources.data_verify_error & errortxt & warningtxt, My.Resources.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Else
