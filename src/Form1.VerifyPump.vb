@@ -54,7 +54,7 @@ Partial Public Class Form1
             Return False
         End If
         Dim Switch As Decimal
-        Dim datadifferent, verify, versiontemp As String
+        Dim datadifferent, verify, readString As String
         Dim verifyok As String
         datadifferent = ""
         verify = ""
@@ -131,43 +131,43 @@ Partial Public Class Form1
         ' Text fields follow the data: version at 512, model at 544, write date at 576 and data
         ' type at 608 (32 bytes each), file name at 640 (128 bytes) and comment at 768 (256
         ' bytes). Trailing NUL and space padding is trimmed before comparing.
-        versiontemp = ByteToString(512, 32).TrimEnd(Chr(0), " ")
-        If childFrm.version <> versiontemp Then
-            verify = verify & vbLf & "Version: Data=" & childFrm.version & " Read=" & versiontemp
+        readString = ByteToString(512, 32).TrimEnd(Chr(0), " ")
+        If childFrm.version <> readString Then
+            verify = verify & vbLf & "Version: Data=" & childFrm.version & " Read=" & readString
         Else
             verifyok = verifyok & vbLf & "Version: OK"
         End If
 
-        versiontemp = ByteToString(544, 32).TrimEnd(Chr(0), " ") 'v1.13m
-        If childFrm.model <> versiontemp Then 'v1.13m
-            verify = verify & vbLf & "Model: Data=" & childFrm.model & " Read=" & versiontemp 'v1.13m
+        readString = ByteToString(544, 32).TrimEnd(Chr(0), " ") 'v1.13m
+        If childFrm.model <> readString Then 'v1.13m
+            verify = verify & vbLf & "Model: Data=" & childFrm.model & " Read=" & readString 'v1.13m
         Else 'v1.13m
             verifyok = verifyok & vbLf & "Model: OK" 'v1.13m
         End If 'v1.13m
 
-        versiontemp = ByteToString(576, 32).TrimEnd(Chr(0), " ")
+        readString = ByteToString(576, 32).TrimEnd(Chr(0), " ")
 
-        If childFrm.writedate <> versiontemp Then
-            verify = verify & vbLf & "Write Date: Data=" & childFrm.writedate & " Read=" & versiontemp
+        If childFrm.writedate <> readString Then
+            verify = verify & vbLf & "Write Date: Data=" & childFrm.writedate & " Read=" & readString
         Else
             verifyok = verifyok & vbLf & "Write Date: OK"
         End If
-        versiontemp = ByteToString(608, 32).TrimEnd(Chr(0), " ")
+        readString = ByteToString(608, 32).TrimEnd(Chr(0), " ")
         ' The data type is compared with a fixed tag rather than a form field.
-        If "ACCELPUMP" <> versiontemp Then
-            verify = verify & vbLf & "Data type: Data=ACCELPUMP Read=" & versiontemp
+        If "ACCELPUMP" <> readString Then
+            verify = verify & vbLf & "Data type: Data=ACCELPUMP Read=" & readString
         Else 'v1.13d
             verifyok = verifyok & vbLf & "Data type: OK"
         End If
-        versiontemp = ByteToString(640, 128).TrimEnd(Chr(0), " ") 'v1.8
-        If childFrm.filename <> versiontemp Then 'v1.8
-            verify = verify & vbLf & "File Name: Data=" & childFrm.filename & " Read=" & versiontemp 'v1.8
+        readString = ByteToString(640, 128).TrimEnd(Chr(0), " ") 'v1.8
+        If childFrm.filename <> readString Then 'v1.8
+            verify = verify & vbLf & "File Name: Data=" & childFrm.filename & " Read=" & readString 'v1.8
         Else 'v1.8
             verifyok = verifyok & vbLf & "File Name: OK" 'v1.8
         End If 'v1.8
-        versiontemp = ByteToString(768, 256).TrimEnd(Chr(0), " ") 'v1.13b
-        If childFrm.comment <> versiontemp Then 'v1.13b
-            verify = verify & vbLf & "Comment: Data=" & childFrm.comment & " Read=" & versiontemp 'v1.13b
+        readString = ByteToString(768, 256).TrimEnd(Chr(0), " ") 'v1.13b
+        If childFrm.comment <> readString Then 'v1.13b
+            verify = verify & vbLf & "Comment: Data=" & childFrm.comment & " Read=" & readString 'v1.13b
         Else 'v1.13b
             verifyok = verifyok & vbLf & "Comment: OK" 'v1.13b
         End If
@@ -218,7 +218,7 @@ Partial Public Class Form1
             Return False
         End If
         Dim readSwitch As Decimal
-        Dim datadifferent, verify, versiontemp As String
+        Dim datadifferent, verify, readString As String
         Dim verifyok As String
         datadifferent = ""
         verify = ""
@@ -282,42 +282,42 @@ Partial Public Class Form1
         If datadifferent = "" Then
             verifyok = "Data: OK"
         End If
-        versiontemp = ByteToString(512, 32).TrimEnd(Chr(0), " ")
-        If version <> versiontemp Then
-            verify = verify & vbLf & "Version: Data=" & version & " Read=" & versiontemp
+        readString = ByteToString(512, 32).TrimEnd(Chr(0), " ")
+        If version <> readString Then
+            verify = verify & vbLf & "Version: Data=" & version & " Read=" & readString
         Else
             verifyok = verifyok & vbLf & "Version: OK"
         End If
 
-        versiontemp = ByteToString(544, 32).TrimEnd(Chr(0), " ") 'v1.13m
-        If model <> versiontemp Then 'v1.13m
-            verify = verify & vbLf & "Model: Data=" & model & " Read=" & versiontemp 'v1.13m
+        readString = ByteToString(544, 32).TrimEnd(Chr(0), " ") 'v1.13m
+        If model <> readString Then 'v1.13m
+            verify = verify & vbLf & "Model: Data=" & model & " Read=" & readString 'v1.13m
         Else 'v1.13m
             verifyok = verifyok & vbLf & "Model: OK" 'v1.13m
         End If 'v1.13m
 
-        versiontemp = ByteToString(576, 32).TrimEnd(Chr(0), " ")
+        readString = ByteToString(576, 32).TrimEnd(Chr(0), " ")
         ' In batch mode a write date mismatch is not reported and counts as OK.
-        If writedate <> versiontemp And Not batch Then
-            verify = verify & vbLf & "Write Date: Data=" & writedate & " Read=" & versiontemp 'v1.13n
+        If writedate <> readString And Not batch Then
+            verify = verify & vbLf & "Write Date: Data=" & writedate & " Read=" & readString 'v1.13n
         Else
             verifyok = verifyok & vbLf & "Write Date: OK"
         End If
-        versiontemp = ByteToString(608, 32).TrimEnd(Chr(0), " ")
-        If "ACCELPUMP" <> versiontemp Then
-            verify = verify & vbLf & "Data type: Data=ACCELPUMP Read=" & versiontemp
+        readString = ByteToString(608, 32).TrimEnd(Chr(0), " ")
+        If "ACCELPUMP" <> readString Then
+            verify = verify & vbLf & "Data type: Data=ACCELPUMP Read=" & readString
         Else 'v1.13d
             verifyok = verifyok & vbLf & "Data type: OK"
         End If
-        versiontemp = ByteToString(640, 128).TrimEnd(Chr(0), " ") 'v1.8
-        If filename <> versiontemp Then 'v1.8
-            verify = verify & vbLf & "File Name: Data=" & filename & " Read=" & versiontemp 'v1.8
+        readString = ByteToString(640, 128).TrimEnd(Chr(0), " ") 'v1.8
+        If filename <> readString Then 'v1.8
+            verify = verify & vbLf & "File Name: Data=" & filename & " Read=" & readString 'v1.8
         Else 'v1.8
             verifyok = verifyok & vbLf & "File Name: OK" 'v1.8
         End If 'v1.8
-        versiontemp = ByteToString(768, 256).TrimEnd(Chr(0), " ") 'v1.13b
-        If comment <> versiontemp Then 'v1.13b
-            verify = verify & vbLf & "Comment: Data=" & comment & " Read=" & versiontemp 'v1.13b
+        readString = ByteToString(768, 256).TrimEnd(Chr(0), " ") 'v1.13b
+        If comment <> readString Then 'v1.13b
+            verify = verify & vbLf & "Comment: Data=" & comment & " Read=" & readString 'v1.13b
         Else 'v1.13b
             verifyok = verifyok & vbLf & "Comment: OK" 'v1.13b
         End If

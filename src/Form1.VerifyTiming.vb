@@ -38,7 +38,7 @@ Partial Public Class Form1
         Dim value2 As Decimal
         Dim count As Integer
 
-        Dim spddegree As String
+        Dim readString As String
         Dim bankvalue As Integer
         If Appsetting.MAP_BANK_1(childFrm.dataType) <> 0 Then
             ' When verifying right after a write, the map choice made for the write is kept and no
@@ -142,53 +142,53 @@ Partial Public Class Form1
 
 
         'Compare Version
-        spddegree = ByteToString(512, 32).TrimEnd(vbNullChar, " ")
+        readString = ByteToString(512, 32).TrimEnd(vbNullChar, " ")
         ' Text fields are fixed-width blocks. Trailing NULs and spaces are trimmed before
         ' comparing, so padding never causes a mismatch.
-        If childFrm.version <> spddegree Then
-            warningtxt &= vbLf & "Version: Data=" & childFrm.version & " Read=" & spddegree
+        If childFrm.version <> readString Then
+            warningtxt &= vbLf & "Version: Data=" & childFrm.version & " Read=" & readString
         Else
             message &= vbLf & "Version: OK"
         End If
 
         'Compare Model
-        spddegree = ByteToString(544, 32).TrimEnd(vbNullChar, " ")
-        If childFrm.model <> spddegree Then
-            warningtxt &= vbLf & "Model: Data=" & childFrm.model & " Read=" & spddegree
+        readString = ByteToString(544, 32).TrimEnd(vbNullChar, " ")
+        If childFrm.model <> readString Then
+            warningtxt &= vbLf & "Model: Data=" & childFrm.model & " Read=" & readString
         Else
             message &= vbLf & "Model: OK"
         End If
 
         'Compare WriteDate
-        spddegree = ByteToString(576, 32).TrimEnd(vbNullChar, " ")
-        If childFrm.writedate <> spddegree Then
-            warningtxt &= vbLf & "Write Date: Data=" & childFrm.writedate & " Read=" & spddegree
+        readString = ByteToString(576, 32).TrimEnd(vbNullChar, " ")
+        If childFrm.writedate <> readString Then
+            warningtxt &= vbLf & "Write Date: Data=" & childFrm.writedate & " Read=" & readString
         Else
             message &= vbLf & "Write Date: OK"
         End If
 
         'Compare Data type
-        spddegree = ByteToString(608, 32).TrimEnd(vbNullChar, " ")
-        If Appsetting.DATATYPE_CONST(childFrm.dataType) <> spddegree Then
-            warningtxt &= vbLf & "Data type: Data=" & Appsetting.DATATYPE_CONST(childFrm.dataType) & " Read=" & spddegree
+        readString = ByteToString(608, 32).TrimEnd(vbNullChar, " ")
+        If Appsetting.DATATYPE_CONST(childFrm.dataType) <> readString Then
+            warningtxt &= vbLf & "Data type: Data=" & Appsetting.DATATYPE_CONST(childFrm.dataType) & " Read=" & readString
         Else
             message &= vbLf & "Data type: OK"
         End If
 
         'Compare FileName
-        spddegree = ByteToString(640, 128).TrimEnd(vbNullChar, " ")
+        readString = ByteToString(640, 128).TrimEnd(vbNullChar, " ")
         ' File name uses a 128-byte block and comment a 256-byte block, unlike the 32-byte fields
         ' above.
-        If childFrm.filename <> spddegree Then
-            warningtxt &= vbLf & "File Name: Data=" & childFrm.filename & " Read=" & spddegree
+        If childFrm.filename <> readString Then
+            warningtxt &= vbLf & "File Name: Data=" & childFrm.filename & " Read=" & readString
         Else
             message &= vbLf & "File Name: OK"
         End If
 
         'Compare Comment
-        spddegree = ByteToString(768, 256).TrimEnd(vbNullChar, " ")
-        If childFrm.comment <> spddegree Then
-            warningtxt &= vbLf & "Comment: Data=" & childFrm.comment & " Read=" & spddegree
+        readString = ByteToString(768, 256).TrimEnd(vbNullChar, " ")
+        If childFrm.comment <> readString Then
+            warningtxt &= vbLf & "Comment: Data=" & childFrm.comment & " Read=" & readString
         Else
             message &= vbLf & "Comment: OK"
         End If
@@ -240,7 +240,7 @@ Partial Public Class Form1
         Dim count As Integer
 
 
-        Dim spddegree As String
+        Dim readString As String
         Dim bankvalue As Integer
         bankvalue = Appsetting.MAP_BANK(datatype)
         ' Map 1 picks bank 1 only if the data type has one.
@@ -298,50 +298,50 @@ Partial Public Class Form1
         End If
 
         'Compare Version
-        spddegree = ByteToString(512, 32).TrimEnd(vbNullChar, " ")
-        If version <> spddegree Then
-            warningtxt &= vbLf & "Version: Data=" & version & " Read=" & spddegree
+        readString = ByteToString(512, 32).TrimEnd(vbNullChar, " ")
+        If version <> readString Then
+            warningtxt &= vbLf & "Version: Data=" & version & " Read=" & readString
         Else
             message &= vbLf & "Version: OK"
         End If
 
         'Compare Model
-        spddegree = ByteToString(544, 32).TrimEnd(vbNullChar, " ")
-        If model <> spddegree Then
-            warningtxt &= vbLf & "Model: Data=" & model & " Read=" & spddegree
+        readString = ByteToString(544, 32).TrimEnd(vbNullChar, " ")
+        If model <> readString Then
+            warningtxt &= vbLf & "Model: Data=" & model & " Read=" & readString
         Else
             message &= vbLf & "Model: OK"
         End If
 
         'Compare WriteDate
-        spddegree = ByteToString(576, 32).TrimEnd(vbNullChar, " ")
+        readString = ByteToString(576, 32).TrimEnd(vbNullChar, " ")
         ' In batch mode a differing write date is never flagged and is reported as OK.
-        If writedate <> spddegree And Not batch Then
-            warningtxt &= vbLf & "Write Date: Data=" & writedate & " Read=" & spddegree
+        If writedate <> readString And Not batch Then
+            warningtxt &= vbLf & "Write Date: Data=" & writedate & " Read=" & readString
         Else
             message &= vbLf & "Write Date: OK"
         End If
 
         'Compare Data type
-        spddegree = ByteToString(608, 32).TrimEnd(vbNullChar, " ")
-        If Appsetting.DATATYPE_CONST(datatype) <> spddegree Then
-            warningtxt &= vbLf & "Data type: Data=" & Appsetting.DATATYPE_CONST(datatype) & " Read=" & spddegree
+        readString = ByteToString(608, 32).TrimEnd(vbNullChar, " ")
+        If Appsetting.DATATYPE_CONST(datatype) <> readString Then
+            warningtxt &= vbLf & "Data type: Data=" & Appsetting.DATATYPE_CONST(datatype) & " Read=" & readString
         Else
             message &= vbLf & "Data type: OK"
         End If
 
         'Compare FileName
-        spddegree = ByteToString(640, 128).TrimEnd(vbNullChar, " ")
-        If filename <> spddegree Then
-            warningtxt &= vbLf & "File Name: Data=" & filename & " Read=" & spddegree
+        readString = ByteToString(640, 128).TrimEnd(vbNullChar, " ")
+        If filename <> readString Then
+            warningtxt &= vbLf & "File Name: Data=" & filename & " Read=" & readString
         Else
             message &= vbLf & "File Name: OK"
         End If
 
         'Compare Comment
-        spddegree = ByteToString(768, 256).TrimEnd(vbNullChar, " ")
-        If comment <> spddegree Then
-            warningtxt &= vbLf & "Comment: Data=" & comment & " Read=" & spddegree
+        readString = ByteToString(768, 256).TrimEnd(vbNullChar, " ")
+        If comment <> readString Then
+            warningtxt &= vbLf & "Comment: Data=" & comment & " Read=" & readString
         Else
             message &= vbLf & "Comment: OK"
         End If
