@@ -453,12 +453,12 @@ Partial Public Class Form1
             If ConnectToolStripMenuItem.Checked = False Then Return
         End If
 
-        Dim selector_form As New Status2Form
+        Dim mfrm As New Status2Form
 
         ' Forms shown with ShowDialog are not disposed when closed, so Dispose is called
         ' explicitly.
-        selector_form.ShowDialog()
-        selector_form.Dispose()
+        mfrm.ShowDialog()
+        mfrm.Dispose()
     End Sub
 
     Private Sub ReplacerSettingToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ReplacerSettingToolStripMenuItem.Click
@@ -470,10 +470,10 @@ Partial Public Class Form1
         ' The replacer settings form opens only when My.Settings.hasReplacer is set. Otherwise an
         ' error is shown.
         If My.Settings.hasReplacer = True Then
-            Dim selector_form As New ReplacerSettingForm
+            Dim mfrm As New ReplacerSettingForm
 
-            selector_form.ShowDialog()
-            selector_form.Dispose()
+            mfrm.ShowDialog()
+            mfrm.Dispose()
         Else
             MessageBox.Show(String.Format(My.Resources.noReplacer_message, "Semi-Full"), My.Resources.messagebox_error, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
@@ -490,10 +490,10 @@ Partial Public Class Form1
         IgnitionModeSetting()
     End Sub
     Private Sub IgnitionModeSetting()
-        Dim selector_form As New IgnitionModeForm
+        Dim mfrm As New IgnitionModeForm
 
-        selector_form.ShowDialog()
-        selector_form.Dispose()
+        mfrm.ShowDialog()
+        mfrm.Dispose()
     End Sub
 
     Private Sub CelsiusToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CelsiusToolStripMenuItem.Click
