@@ -108,7 +108,6 @@ Partial Public Class Form1
                     ' Columns 32 and up go to the upper half of the image, which starts at byte
                     ' 2048, using the same row stride. Example: j = 1, dataX = 33 gives (32 + 1) *
                     ' 2 + 2048 = 2114.
-                    Dim subaddress As Integer = (j * 32 + dataX - 32) * 2 + 2048
                     readTemp((j * 32 + dataX - 32) * 2 + 0 + 2048) = setparam \ 256
                     readTemp((j * 32 + dataX - 32) * 2 + 1 + 2048) = setparam And &HFF
                 Else
@@ -116,7 +115,6 @@ Partial Public Class Form1
                     ' address. Example: j = 0, dataX = 5 gives bytes 10 and 11. The 21 rows reach
                     ' byte 1343, so the zeros written for rows 8 to 20 overlap the text fields at
                     ' 512 to 1023.
-                    Dim subaddress As Integer = (j * 32 + dataX) * 2
                     readTemp((j * 32 + dataX) * 2 + 0) = setparam \ 256
                     readTemp((j * 32 + dataX) * 2 + 1) = setparam And &HFF
                 End If
@@ -229,12 +227,10 @@ Partial Public Class Form1
                     End If
                 End If
                 If dataX > 31 Then
-                    Dim subaddress As Integer = (j * 32 + dataX - 32) * 2 + 2048
                     readTemp((j * 32 + dataX - 32) * 2 + 0 + 2048) = setparam \ 256
                     readTemp((j * 32 + dataX - 32) * 2 + 1 + 2048) = setparam And &HFF
 
                 Else
-                    Dim subaddress As Integer = (j * 32 + dataX) * 2
                     readTemp((j * 32 + dataX) * 2 + 0) = setparam \ 256
                     readTemp((j * 32 + dataX) * 2 + 1) = setparam And &HFF
                 End If
@@ -426,8 +422,7 @@ Partial Public Class Form1
                 buff(i * 2 + 1) = readTemp(startaddress + i * 2)
             End If
         Next
-        Dim str As String = Encoding.UTF8.GetString(buff)
-        Return str
+        Return Encoding.UTF8.GetString(buff)
     End Function
 
     ''' <summary>

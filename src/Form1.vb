@@ -78,13 +78,9 @@ Partial Public Class Form1
         Dim sub_x As Decimal
         Dim sub2_x As Decimal
         Dim sub3_x As Decimal
-        Dim Address As Integer
-        Dim Address_H As Integer
-        Dim tempInt As Integer
         Dim MapSelectBox As MapSelectForm
         Dim writeMap As Integer
         Dim writeMap_H As Integer
-        Dim EC As Integer
 
         Dim adr As Integer
         '通信開始チェック-----------------------------------------------------------------------
@@ -152,11 +148,9 @@ Partial Public Class Form1
                 If x > 31 Then
                     ' Example: row i=2, column x=5 goes to bytes (2*32+5)*2 = 138 and 139. Column
                     ' x=35 in row 0 goes to 0x806 and 0x807.
-                    EC = (i * 32 + x - 32) * 2 + &H800
                     readTemp((i * 32 + x - 32) * 2 + 0 + &H800) = System.Convert.ToInt64(data) \ 256
                     readTemp((i * 32 + x - 32) * 2 + 1 + &H800) = System.Convert.ToInt64(data) And &HFF
                 Else
-                    EC = (i * 32 + x) * 2
                     ' Convert.ToInt64 rounds the scaled Decimal to the nearest integer, with
                     ' halves going to even, so 2.5 is sent as 2.
                     readTemp((i * 32 + x) * 2 + 0) = System.Convert.ToInt64(data) \ 256
@@ -264,13 +258,9 @@ Partial Public Class Form1
         Dim sub_x As Decimal
         Dim sub2_x As Decimal
         Dim sub3_x As Decimal
-        Dim temp As Integer
         Dim i, j, x As Integer
-        Dim Address As Integer
-        Dim Address_H As Integer
         Dim writeMap As Integer
         Dim writeMap_H As Integer
-        Dim EC As Integer
 
         '通信開始チェック-----------------------------------------------------------------------
         If ConnectToolStripMenuItem.Checked = False Then           '通信していないなら
@@ -297,11 +287,9 @@ Partial Public Class Form1
                     If data < 0 Then data = 0
                 End If
                 If x > 31 Then                  'アドレス上位下位設定
-                    EC = (i * 32 + x - 32) * 2 + &H800
                     readTemp((i * 32 + x - 32) * 2 + 0 + &H800) = System.Convert.ToInt64(data) \ 256
                     readTemp((i * 32 + x - 32) * 2 + 1 + &H800) = System.Convert.ToInt64(data) And &HFF
                 Else
-                    EC = (i * 32 + x) * 2
                     readTemp((i * 32 + x) * 2 + 0) = System.Convert.ToInt64(data) \ 256
                     readTemp((i * 32 + x) * 2 + 1) = System.Convert.ToInt64(data) And &HFF
                 End If
