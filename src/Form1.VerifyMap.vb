@@ -45,13 +45,13 @@ Partial Public Class Form1
 
                 ' Word from bytes 0x10 (high) and 0x11 (low) of the setting read. If bit 0 is set
                 ' the user picks which map to compare, otherwise map 0 is used.
-                verifyCount = CInt(readTemp(&H10) * 256 + readTemp(&H11))
+                verifyCount = readTemp(&H10) * 256 + readTemp(&H11)
                 If (verifyCount And &H1S) Then
                     Dim tempMapSelectForm As New MapSelectForm
-                    tempMapSelectForm.mapname = CStr(Appsetting.MAP_NAME(childFrm.dataType))
+                    tempMapSelectForm.mapname = Appsetting.MAP_NAME(childFrm.dataType)
                     tempMapSelectForm.check = childFrm.writedmap
                     If tempMapSelectForm.ShowDialog = Windows.Forms.DialogResult.OK Then
-                        childFrm.writedmap = CInt(tempMapSelectForm.result)
+                        childFrm.writedmap = tempMapSelectForm.result
                     Else
                         tempMapSelectForm.Dispose()
                         Return False
@@ -99,12 +99,12 @@ Partial Public Class Form1
                 If i < 32 Then
                     ' Each cell is a big-endian 16-bit word, 32 columns per throttle row. For i=3,
                     ' j=2 the word is at bytes (2*32+3)*2 = 134 and 135.
-                    subData = CInt(readTemp((j * 32 + i) * 2 + 0) * 256 + readTemp((j * 32 + i) * 2 + 1))
+                    subData = readTemp((j * 32 + i) * 2 + 0) * 256 + readTemp((j * 32 + i) * 2 + 1)
                 Else
                     ' Columns 32 and up sit 2048 (0x800) bytes further into readTemp. The two
                     ' high-bank blocks must therefore follow the two low-bank blocks in the read
                     ' list.
-                    subData = CInt(readTemp((j * 32 + (i - 32)) * 2 + 0 + 2048) * 256 + readTemp((j * 32 + (i - 32)) * 2 + 1 + 2048))
+                    subData = readTemp((j * 32 + (i - 32)) * 2 + 0 + 2048) * 256 + readTemp((j * 32 + (i - 32)) * 2 + 1 + 2048)
                 End If
 
                 If Appsetting.MAP_SIGNFLAG(childFrm.dataType) Then
@@ -156,9 +156,9 @@ Partial Public Class Form1
                 If i < 32 Then
                     ' Sub-table 1 starts at 0x540, sub-table 2 at 0x580 and sub-table 3 at 0x5C0.
                     ' Columns 32 and up are 0x800 further on, as in the map.
-                    subFormData = CDec(CInt(readTemp(i * 2 + &H540S) * 256 + readTemp(i * 2 + &H540S + 1)))
+                    subFormData = readTemp(i * 2 + &H540S) * 256 + readTemp(i * 2 + &H540S + 1)
                 Else
-                    subFormData = CDec(CInt(readTemp((i - 32) * 2 + &H540S + &H800S) * 256 + readTemp((i - 32) * 2 + &H540S + 1 + &H800S)))
+                    subFormData = readTemp((i - 32) * 2 + &H540S + &H800S) * 256 + readTemp((i - 32) * 2 + &H540S + 1 + &H800S)
                 End If
 
                 If Appsetting.MAP_SIGNFLAG(childFrm.dataType) Then
@@ -202,9 +202,9 @@ Partial Public Class Form1
             For i = 0 To Appsetting.SUBFORM2_COLUM(childFrm.dataType) - 1
                 Dim subFormData As Decimal
                 If i < 32 Then
-                    subFormData = CDec(CInt(readTemp(i * 2 + &H580S) * 256 + readTemp(i * 2 + &H580S + 1)))
+                    subFormData = readTemp(i * 2 + &H580S) * 256 + readTemp(i * 2 + &H580S + 1)
                 Else
-                    subFormData = CDec(CInt(readTemp((i - 32) * 2 + &H580S + &H800S) * 256 + readTemp((i - 32) * 2 + &H580S + 1 + &H800S)))
+                    subFormData = readTemp((i - 32) * 2 + &H580S + &H800S) * 256 + readTemp((i - 32) * 2 + &H580S + 1 + &H800S)
                 End If
                 
                 ' Unlike sub-table 1, this word is always read as signed, whatever MAP_SIGNFLAG
@@ -236,9 +236,9 @@ Partial Public Class Form1
             For i = 0 To Appsetting.SUBFORM3_COLUM(childFrm.dataType) - 1
                 Dim subFormData As Decimal
                 If i < 32 Then
-                    subFormData = CDec(CInt(readTemp(i * 2 + &H5C0S) * 256 + readTemp(i * 2 + &H5C0S + 1)))
+                    subFormData = readTemp(i * 2 + &H5C0S) * 256 + readTemp(i * 2 + &H5C0S + 1)
                 Else
-                    subFormData = CDec(CInt(readTemp((i - 32) * 2 + &H5C0S + &H800S) * 256 + readTemp((i - 32) * 2 + &H5C0S + 1 + &H800S)))
+                    subFormData = readTemp((i - 32) * 2 + &H5C0S + &H800S) * 256 + readTemp((i - 32) * 2 + &H5C0S + 1 + &H800S)
                 End If
 
                 If subFormData >= &H8000 Then

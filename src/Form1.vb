@@ -223,7 +223,7 @@ Partial Public Class Form1
         ' even if the write fails. The format gives 19 characters, which fits the 32-byte slot.
         childFrm.writedate = DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss")
         StringToByte(&H640, childFrm.writedate, 32)
-        StringToByte(&H660, CStr(DATATYPE_CONST(childFrm.dataType)), 32)
+        StringToByte(&H660, DATATYPE_CONST(childFrm.dataType), 32)
         StringToByte(&H680, childFrm.filename, 128)
         StringToByte(&H700, childFrm.comment, 256)
         writeMap = MAP_BANK(childFrm.dataType)
@@ -351,7 +351,7 @@ Partial Public Class Form1
         StringToByte(&H620, model, 32)
         writedate = DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss")
         StringToByte(&H640, writedate, 32)
-        StringToByte(&H660, CStr(DATATYPE_CONST(datatype)), 32)
+        StringToByte(&H660, DATATYPE_CONST(datatype), 32)
         StringToByte(&H680, filename, 128)
         StringToByte(&H700, comment, 256)
         writeMap = MAP_BANK(datatype)
