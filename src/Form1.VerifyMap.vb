@@ -24,16 +24,16 @@ Partial Public Class Form1
         End If
         
         Dim mapStartBank As Integer
-        Dim subData As Object
+        Dim readMapData As Object
 
         'Check Map data first
         Dim MAPerrorStr As String = ""
         Dim subErrorStr As String = ""
 
         Dim readString As String
-        Dim verifyCount As Integer
+        Dim settingWord As Integer
 
-        Dim map_start_bank As Integer
+        Dim mapStartBankH As Integer
 
         '########################################################################
         'Map start bank
@@ -45,8 +45,8 @@ Partial Public Class Form1
 
                 ' Word from bytes 0x10 (high) and 0x11 (low) of the setting read. If bit 0 is set
                 ' the user picks which map to compare, otherwise map 0 is used.
-                verifyCount = readTemp(&H10) * 256 + readTemp(&H11)
-                If (verifyCount And &H1S) Then
+                settingWord = readTemp(&H10) * 256 + readTemp(&H11)
+                If (settingWord And &H1S) Then
                     Dim tempMapSelectForm As New MapSelectForm
                     tempMapSelectForm.mapname = Appsetting.MAP_NAME(childFrm.dataType)
                     tempMapSelectForm.check = childFrm.writedmap
@@ -70,18 +70,18 @@ Partial Public Class Form1
         'Map start address
         '########################################################################
         mapStartBank = Appsetting.MAP_BANK(childFrm.dataType)
-        map_start_bank = Appsetting.MAP_BANK_H(childFrm.dataType)
+        mapStartBankH = Appsetting.MAP_BANK_H(childFrm.dataType)
 
         ' The second map bank is used only when the model has one and map 1 was chosen.
         If Not Appsetting.MAP_BANK_1(childFrm.dataType) = 0 And childFrm.writedmap = 1 Then
             mapStartBank = Appsetting.MAP_BANK_1(childFrm.dataType)
-            map_start_bank = Appsetting.MAP_BANK_1H(childFrm.dataType)
+            mapStartBankH = Appsetting.MAP_BANK_1H(childFrm.dataType)
         End If
 
         ' readTemp is replaced by each readdata call, so the setting bytes used above are gone
         ' after this read. More than 32 speed columns also need the two high-bank blocks.
         If Appsetting.SPDCOLUM(childFrm.dataType) > 32 Then
-            If readdata(My.Resources.Resources.title_data_verify, New Integer() {mapStartBank, mapStartBank + &H400, map_start_bank, map_start_bank + &H400}) = False Then Return False
+            If readdata(My.Resources.Resources.title_data_verify, New Integer() {mapStartBank, mapStartBank + &H400, mapStartBankH, mapStartBankH + &H400}) = False Then Return False
         Else
             If readdata(My.Resources.Resources.title_data_verify, New Integer() {mapStartBank, mapStartBank + &H400}) = False Then Return False
         End If
@@ -99,31 +99,31 @@ Partial Public Class Form1
                 If i < 32 Then
                     ' Each cell is a big-endian 16-bit word, 32 columns per throttle row. For i=3,
                     ' j=2 the word is at bytes (2*32+3)*2 = 134 and 135.
-                    subData = readTemp((j * 32 + i) * 2 + 0) * 256 + readTemp((j * 32 + i) * 2 + 1)
+                    readMapData = readTemp((j * 32 + i) * 2 + 0) * 256 + readTemp((j * 32 + i) * 2 + 1)
                 Else
                     ' Columns 32 and up sit 2048 (0x800) bytes further into readTemp. The two
                     ' high-bank blocks must therefore follow the two low-bank blocks in the read
                     ' list.
-                    subData = readTemp((j * 32 + (i - 32)) * 2 + 0 + 2048) * 256 + readTemp((j * 32 + (i - 32)) * 2 + 1 + 2048)
+                    readMapData = readTemp((j * 32 + (i - 32)) * 2 + 0 + 2048) * 256 + readTemp((j * 32 + (i - 32)) * 2 + 1 + 2048)
                 End If
 
                 If Appsetting.MAP_SIGNFLAG(childFrm.dataType) Then
                     ' Two's complement: raw 0xFFFE (65534) becomes 65534 - 65536 = -2.
-                    If subData >= &H8000 Then
-                        subData = subData - &H10000
+                    If readMapData >= &H8000 Then
+                        readMapData = readMapData - &H10000
                     End If
                 End If
 
                 ' Raw 1234 with a point adjust of 10 gives 123.4, which must equal the grid cell
                 ' exactly.
-                subData = subData / Appsetting.MAP_POINTADJUST(childFrm.dataType)
+                readMapData = readMapData / Appsetting.MAP_POINTADJUST(childFrm.dataType)
 
                 ' Out-of-range values are reported before the grid comparison. Exit For here and
                 ' after the inner loop means only the first bad cell of the map is listed.
-                If subData > ModelSetting.VALUE_MAX(childFrm.dataType) Or subData < ModelSetting.VALUE_MIN(childFrm.dataType) Then
+                If readMapData > ModelSetting.VALUE_MAX(childFrm.dataType) Or readMapData < ModelSetting.VALUE_MIN(childFrm.dataType) Then
                     ' The Rpm label is the column index times SPDRESOLUTION; a resolution of 250
                     ' puts column 4 at 1000.
-                    MAPerrorStr = MAPerrorStr + vbLf + "Data Value: Th=" + CStr(j * 5) + "% Rpm=" + CStr(i * Appsetting.SPDRESOLUTION(childFrm.dataType)) + " Read=" & subData
+                    MAPerrorStr = MAPerrorStr + vbLf + "Data Value: Th=" + CStr(j * 5) + "% Rpm=" + CStr(i * Appsetting.SPDRESOLUTION(childFrm.dataType)) + " Read=" & readMapData
 
                     Exit For
                 End If
@@ -131,8 +131,8 @@ Partial Public Class Form1
                 'Check map data
                 Dim mapData As Decimal = CDec(childFrm.DataGridViewUserControl1(i, 20 - j).Value)
 
-                If mapData <> subData Then
-                    MAPerrorStr = MAPerrorStr + vbLf + "Map Data: Th=" + CStr(j * 5) + "% Rpm=" + CStr(i * Appsetting.SPDRESOLUTION(childFrm.dataType)) + " Data=" + CStr(mapData) + " Read=" & subData
+                If mapData <> readMapData Then
+                    MAPerrorStr = MAPerrorStr + vbLf + "Map Data: Th=" + CStr(j * 5) + "% Rpm=" + CStr(i * Appsetting.SPDRESOLUTION(childFrm.dataType)) + " Data=" + CStr(mapData) + " Read=" & readMapData
 
                     Exit For
                 End If

@@ -182,61 +182,61 @@ Partial Public Class Form1
         End If
 
         Dim readString As String
-        Dim writeString As String
+        Dim trimmedString As String
 
         'バージョン
         readString = ByteToString(1536, 32)
         ' The fields are fixed width and padded with NUL or spaces. They are 32 bytes each from
         ' 1536, then 128 for the file name and 256 for the comment, ending at 2048.
-        writeString = readString.TrimEnd(Chr(0), Chr(32))
-        If version <> writeString Then
-            check_message3 = check_message3 & vbLf & "Version: Data=" & version & " Read=" & writeString
+        trimmedString = readString.TrimEnd(Chr(0), Chr(32))
+        If version <> trimmedString Then
+            check_message3 = check_message3 & vbLf & "Version: Data=" & version & " Read=" & trimmedString
         Else
             check_message2 = check_message2 & vbLf & "Version: OK"
         End If
 
         'モデル
         readString = ByteToString(1568, 32)
-        writeString = readString.TrimEnd(Chr(0), Chr(32))
-        If model <> writeString Then
-            check_message3 = check_message3 & vbLf & "Model: Data=" & model & " Read=" & writeString
+        trimmedString = readString.TrimEnd(Chr(0), Chr(32))
+        If model <> trimmedString Then
+            check_message3 = check_message3 & vbLf & "Model: Data=" & model & " Read=" & trimmedString
         Else
             check_message2 = check_message2 & vbLf & "Model: OK"
         End If
 
         '書込日付
         readString = ByteToString(1600, 32)
-        writeString = readString.TrimEnd(Chr(0), Chr(32))
+        trimmedString = readString.TrimEnd(Chr(0), Chr(32))
         ' In batch mode the write date is not compared and is always shown as OK.
-        If writedate <> writeString And batch = False Then
-            check_message3 = check_message3 & vbLf & "Write Date: Data=" & writedate & " Read=" & writeString
+        If writedate <> trimmedString And batch = False Then
+            check_message3 = check_message3 & vbLf & "Write Date: Data=" & writedate & " Read=" & trimmedString
         Else
             check_message2 = check_message2 & vbLf & "Write Date: OK"
         End If
 
         'データ種類
         readString = ByteToString(1632, 32)
-        writeString = readString.TrimEnd(Chr(0), Chr(32))
-        If DATATYPE_CONST(datatype) <> writeString Then
-            check_message3 = check_message3 & vbLf & "Data type: Data=" & DATATYPE_CONST(datatype) & " Read=" & writeString
+        trimmedString = readString.TrimEnd(Chr(0), Chr(32))
+        If DATATYPE_CONST(datatype) <> trimmedString Then
+            check_message3 = check_message3 & vbLf & "Data type: Data=" & DATATYPE_CONST(datatype) & " Read=" & trimmedString
         Else
             check_message2 = check_message2 & vbLf & "Data type: OK"
         End If
 
         'ファイル名
         readString = ByteToString(1664, 128)
-        writeString = readString.TrimEnd(Chr(0), Chr(32))
-        If filename <> writeString Then
-            check_message3 = check_message3 & vbLf & "File Name: Data=" & filename & " Read=" & writeString
+        trimmedString = readString.TrimEnd(Chr(0), Chr(32))
+        If filename <> trimmedString Then
+            check_message3 = check_message3 & vbLf & "File Name: Data=" & filename & " Read=" & trimmedString
         Else
             check_message2 = check_message2 & vbLf & "File Name: OK"
         End If
 
         'コメント
         readString = ByteToString(1792, 256)
-        writeString = readString.TrimEnd(Chr(0), Chr(32))
-        If comment <> writeString Then
-            check_message3 = check_message3 & vbLf & "Comment: Data=" & comment & " Read=" & writeString
+        trimmedString = readString.TrimEnd(Chr(0), Chr(32))
+        If comment <> trimmedString Then
+            check_message3 = check_message3 & vbLf & "Comment: Data=" & comment & " Read=" & trimmedString
         Else
             check_message2 = check_message2 & vbLf & "Comment: OK"
         End If

@@ -82,7 +82,7 @@ Partial Public Class Form1
         Dim writeMap As Integer
         Dim writeMap_H As Integer
 
-        Dim adr As Integer
+        Dim settingWord As Integer
         '通信開始チェック-----------------------------------------------------------------------
         If ConnectToolStripMenuItem.Checked = False Then           '通信していないなら
             Connect()                                              '通信開始処理へ
@@ -99,8 +99,8 @@ Partial Public Class Form1
             ' Bytes 16 and 17 of the settings just read form one big-endian word. When bit 0 is
             ' set, the controller allows two banks, so the user is asked which one to use.
             ' Example: bytes 0x00, 0x03 give 3, which has bit 0 set.
-            adr = CInt(readTemp(16)) * &H100 + CInt(readTemp(17))
-            If ((adr And 1) <> 0) Then
+            settingWord = CInt(readTemp(16)) * &H100 + CInt(readTemp(17))
+            If ((settingWord And 1) <> 0) Then
                 MapSelectBox = New MapSelectForm()
                 MapSelectBox.mapname = MAP_NAME(childFrm.dataType)
                 MapSelectBox.check = childFrm.writedmap
@@ -379,7 +379,7 @@ Partial Public Class Form1
         Dim i, j As Integer
         Dim Address As Integer
         Dim MapSelectBox As MapSelectForm
-        Dim adr As Integer
+        Dim settingWord As Integer
 
         '通信開始チェック-----------------------------------------------------------------------
         If ConnectToolStripMenuItem.Checked = False Then           '通信していないなら
@@ -403,8 +403,8 @@ Partial Public Class Form1
         End If
         ' This is the same settings word used for maps. For the pump image it is always read, with
         ' no per-type bank check.
-        adr = CInt(readTemp(16)) * &H100 + CInt(readTemp(17))
-        If ((adr And 1) <> 0) Then
+        settingWord = CInt(readTemp(16)) * &H100 + CInt(readTemp(17))
+        If ((settingWord And 1) <> 0) Then
             MapSelectBox = New MapSelectForm()
             MapSelectBox.mapname = PUMP_NAME
             MapSelectBox.check = childFrm.writedmap
