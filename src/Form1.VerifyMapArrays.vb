@@ -31,8 +31,8 @@ Partial Public Class Form1
         Dim i As Integer
         Dim j As Integer
 
-        Dim m As Object
-        Dim n As Decimal
+        Dim readMapData As Object
+        Dim mapData As Decimal
 
         Dim subdatal As Decimal
         Dim subdatal2 As Decimal
@@ -63,27 +63,27 @@ Partial Public Class Form1
                 If i < 32 Then
                     ' Each cell is a big-endian 16-bit word, 32 columns per row. For example, j=2,
                     ' i=5 gives word 69, which is bytes 138 and 139.
-                    m = readTemp((j * 32 + i) * 2 + 0) * 256 + readTemp((j * 32 + i) * 2 + 1)
+                    readMapData = readTemp((j * 32 + i) * 2 + 0) * 256 + readTemp((j * 32 + i) * 2 + 1)
                 Else
-                    m = readTemp((j * 32 + i - 32) * 2 + 0 + 2048) * 256 + readTemp((j * 32 + i - 32) * 2 + 1 + 2048)
+                    readMapData = readTemp((j * 32 + i - 32) * 2 + 0 + 2048) * 256 + readTemp((j * 32 + i - 32) * 2 + 1 + 2048)
                 End If
                 ' Converts the raw word to a signed value, so 65535 becomes -1.
                 If MAP_SIGNFLAG(datatype) = True Then
-                    If m >= 32768 Then
-                        m = m - 65536
+                    If readMapData >= 32768 Then
+                        readMapData = readMapData - 65536
                     End If
                 End If
-                m = m / MAP_POINTADJUST(datatype)
+                readMapData = readMapData / MAP_POINTADJUST(datatype)
                 ' A value outside the allowed range is reported with only its read value, and no
                 ' comparison is made.
-                If m > VALUE_MAX(datatype) Or m < VALUE_MIN(datatype) Then
-                    check_message = check_message & vbLf & "Data Value: Th=" & CStr(j * 5) & "% Rpm=" & CStr(i * SPDRESOLUTION(datatype)) & " Read=" & m
+                If readMapData > VALUE_MAX(datatype) Or readMapData < VALUE_MIN(datatype) Then
+                    check_message = check_message & vbLf & "Data Value: Th=" & CStr(j * 5) & "% Rpm=" & CStr(i * SPDRESOLUTION(datatype)) & " Read=" & readMapData
                     Exit For
                 Else
                     ' Row j is throttle j*5%, but maindata holds the rows in reverse order.
-                    n = maindata(i, 20 - j)
-                    If n <> m Then
-                        check_message = check_message & vbLf & "Map Data: Th=" & CStr(j * 5) & "% Rpm=" & CStr(i * SPDRESOLUTION(datatype)) & " Data=" & n & " Read=" & m
+                    mapData = maindata(i, 20 - j)
+                    If mapData <> readMapData Then
+                        check_message = check_message & vbLf & "Map Data: Th=" & CStr(j * 5) & "% Rpm=" & CStr(i * SPDRESOLUTION(datatype)) & " Data=" & mapData & " Read=" & readMapData
                         ' This leaves only the row loop. The check below also ends the column
                         ' loop, so only the first map mismatch is reported.
                         Exit For
