@@ -43,7 +43,7 @@ Partial Public Class Form1
             ' Lets pending UI messages run after the write, before the port is purged and closed.
             System.Windows.Forms.Application.DoEvents()
         End If
-        bRet = PurgeComm(hComm, 15)
+        bRet = PurgeComm(hComm, PURGE_TXABORT Or PURGE_TXCLEAR Or PURGE_RXABORT Or PURGE_RXCLEAR)
         commOK = False
         Timer1.Enabled = False
         ConnectToolStripMenuItem.Checked = False
